@@ -5,9 +5,11 @@ Imports System.Drawing
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
+    Private OKtoGraph As Boolean
+    Private CSVPath As String
+    Private DGLoaded As Boolean
 
-
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         b_Import_MAF_Table()
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -503,10 +505,10 @@ NextLoop:
           MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 myGraphPane = ZedGraphControl1.GraphPane
                 ZedGraph1.GraphPane = New GraphPane( _
-                myGraphPane.PaneRect, _
-                myGraphPane.Title, _
-                myGraphPane.XAxis.Title, _
-                myGraphPane.YAxis.Title)
+                myGraphPane.Rect, _
+                myGraphPane.Title.Text, _
+                myGraphPane.XAxis.Title.Text, _
+                myGraphPane.YAxis.Title.Text)
                 ZedGraph1.Refresh()
                 GraphCount = 0
             End If
@@ -532,7 +534,7 @@ NextLoop:
                 GraphLine = Color.Brown
         End Select
 
-        thisPane.GraphPane.Title = xFileInfo.Name
+        thisPane.GraphPane.Title.Text = xFileInfo.Name
         thisPane.IsShowPointValues = True
 
         ' HZ is raised before it is stored, so the first point is at 1500 Hz and point n is at
@@ -553,10 +555,10 @@ NextLoop:
             thisPane.GraphPane.AddCurve(xFileInfo.Name, _
             Intake, Grams_Per_Second, GraphLine, SymbolType.Diamond)
 
-            thisPane.GraphPane.YAxis.Title = "Grams Per Second"
-            thisPane.GraphPane.XAxis.Title = "Frequency (Hertz)"
+            thisPane.GraphPane.YAxis.Title.Text = "Grams Per Second"
+            thisPane.GraphPane.XAxis.Title.Text = "Frequency (Hertz)"
 
-            thisPane.GraphPane.AxisFill = New Fill(Color.White, _
+            thisPane.GraphPane.Chart.Fill = New Fill(Color.White, _
               Color.White)
             thisPane.AxisChange()
         Catch ex As Exception
@@ -646,7 +648,7 @@ NextLoop:
         End Select
 
     End Sub
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         Dim dlg As New OpenFileDialog
         dlg.Filter = "*.csv|*.csv"
         If dlg.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
@@ -676,7 +678,7 @@ NextLoop:
 
 
     End Sub
-    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         Dim dlg As New SaveFileDialog
         dlg.Filter = "Comma-Separated Values (*.csv)|*.csv"
         dlg.Title = "Save Changes"
@@ -685,7 +687,7 @@ NextLoop:
         If Not dlg.FileName = "" Then ExportDataGrid(dlg.FileName)
 
     End Sub
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         FillTheGrid(CSVPath)
     End Sub
     ''' <summary>
@@ -699,10 +701,10 @@ NextLoop:
         Dim myGraphPane As GraphPane
         myGraphPane = ZedGraphControl1.GraphPane
         ZedGraph1.GraphPane = New GraphPane( _
-        myGraphPane.PaneRect, _
-        myGraphPane.Title, _
-        myGraphPane.XAxis.Title, _
-        myGraphPane.YAxis.Title)
+        myGraphPane.Rect, _
+        myGraphPane.Title.Text, _
+        myGraphPane.XAxis.Title.Text, _
+        myGraphPane.YAxis.Title.Text)
         ZedGraph1.Refresh()
         GraphCount = 0
 
@@ -740,7 +742,7 @@ NextLoop:
 
     End Sub
 
-    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
         b_Import_Timing_Table()
     End Sub
 

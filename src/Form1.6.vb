@@ -220,7 +220,7 @@ Partial Public Class Form1
     ''' Grid6TopMargin, matching the load axis used by the CSV export. The count follows drawn rows,
     ''' not the row index.
     ''' </summary>
-    Private Sub DataGrid6_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid6_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid6.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -247,7 +247,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid3TopMargin.
     ''' </summary>
-    Private Sub DataGrid3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid3.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -272,7 +272,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid4TopMargin.
     ''' </summary>
-    Private Sub DataGrid4_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid4_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid4.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -297,7 +297,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid5TopMargin.
     ''' </summary>
-    Private Sub DataGrid5_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid5_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid5.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -321,7 +321,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid7TopMargin.
     ''' </summary>
-    Private Sub DataGrid7_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid7_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid7.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -344,7 +344,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid8TopMargin.
     ''' </summary>
-    Private Sub DataGrid8_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid8_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid8.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -367,7 +367,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Same labelling as DataGrid6_Paint, keyed on Grid9TopMargin.
     ''' </summary>
-    Private Sub DataGrid9_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub DataGrid9_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGrid9.Paint
         Dim lastY As Integer = 0
         Dim rowHead As String
         Dim ctr As Integer
@@ -404,7 +404,7 @@ Partial Public Class Form1
     ''' Captures the top of each grid's first row as its paint margin when its tab is shown, so the
     ''' row labels line up with the cells.
     ''' </summary>
-    Private Sub TabControl2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControl2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl2.SelectedIndexChanged
         ComboBox1.Enabled = False
         Button16.Enabled = False
         Select Case TabControl2.SelectedIndex
@@ -461,7 +461,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
 
         Reload_Spark_Tables()
 
@@ -473,7 +473,7 @@ Partial Public Class Form1
         ' Does nothing until a timing table path has been set.
         If gTimingTablePath = "" Then Exit Sub
 
-        TimingTableImported = ImportTimingTable(gTimingTablePath)
+        TimingTableImported = ImportTimingTable(gTimingTablePath, 3, False)
 
         If TimingTableImported Then
             FillSparkTable()
@@ -508,19 +508,19 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
 
         b_Remove_Timing()
 
     End Sub
 
-    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
 
         b_Add_Timing()
 
     End Sub
 
-    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
 
         b_Save_New_GFS_Table()
 
@@ -606,7 +606,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         If ComboBox1.Text = "" Then Exit Sub
         ' Cleared before the dialog opens so that only the dialog can cancel the rebuild.
         CancelCustomUpdate = False
@@ -646,93 +646,93 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         If m_Create_Config_File() Then StatusBar1.Text = "Spark Table Variance file: " & Config_File_Path
 
     End Sub
 
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
 
         Call b_Import_Scan_Data()
 
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Call b_Import_MAF_Table()
 
     End Sub
 
-    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         Call b_Import_VE_Table()
 
     End Sub
 
-    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
         Call b_Import_Timing_Table()
 
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
         Button3.PerformClick()
     End Sub
 
-    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
         Button7.PerformClick()
 
 
     End Sub
 
-    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         b_Save_New_GFS_Table()
 
     End Sub
 
-    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
         b_Export_MBTS_Table()
 
     End Sub
 
-    Private Sub DataGrid7_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DataGrid7_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid7.KeyUp
         ' Any key released in the grid marks it modified, even one that changes no value.
         Grid7Modified = True
         DataGrid7.Text = "Changes not saved..."
     End Sub
 
-    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
         b_Export_MBTS_Table()
 
     End Sub
 
-    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         b_Add_Timing()
 
     End Sub
 
-    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
         b_Remove_Timing()
 
     End Sub
 
-    Private Sub MenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
         b_Close_Application()
 
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
 
         b_Change_Config_File()
 
 
     End Sub
 
-    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
 
         Dim frm As New frmCompareTables
         frm.Show()
 
     End Sub
 
-    Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
         ' huh is reset before the dialog opens; the new table is filled whatever the dialog
         ' returns.
         huh = False
@@ -746,13 +746,13 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
 
         b_Export_VE_Changes()
 
     End Sub
 
-    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
         Dim chResult As MsgBoxResult
         chResult = MessageBox.Show("Are you sure you want to clear the KR history from the SVT file?", _
         "Clear KR History", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -920,31 +920,31 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub DataGrid3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid3.Click
         CurrentGridNumber = 3
     End Sub
 
-    Private Sub DataGrid4_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid4.Click
         CurrentGridNumber = 4
     End Sub
 
-    Private Sub DataGrid5_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid5.Click
         CurrentGridNumber = 5
     End Sub
 
-    Private Sub DataGrid6_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid6.Click
         CurrentGridNumber = 6
     End Sub
 
-    Private Sub DataGrid7_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid7.Click
         CurrentGridNumber = 7
     End Sub
 
-    Private Sub DataGrid8_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid8_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid8.Click
         CurrentGridNumber = 8
     End Sub
 
-    Private Sub DataGrid9_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid9_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid9.Click
         CurrentGridNumber = 9
     End Sub
 

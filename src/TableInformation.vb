@@ -1,8 +1,28 @@
 Partial Module TableInformation
     ''' <summary>
-    ''' Upper bounds are inclusive, so this holds 13 by 21 strings.
+    ''' Upper bounds are inclusive, so this holds 14 by 41 strings: fields 1 to 13 (TP) of tables 1
+    ''' to 40.
     ''' </summary>
-    Public Table_Information(12, 20) As String
+    Public Table_Information(13, 40) As String
+    ''' <summary>
+    ''' The PCM data file: a section per OSID with keys named after RT, and a section
+    ''' "OSID.n" per additional table n with keys named after TP.
+    ''' </summary>
+    Public PCM_File_Path As String = Application.StartupPath & "\PCM_Tables.ini"
+    Public Function GetParameters(ByVal OSID As String, ByVal index As RT) As String
+        Return ReadINI.sGetINI(PCM_File_Path, OSID, index.ToString, "")
+    End Function
+    ''' <summary>
+    ''' Fills Table_Information with tables 1 to 40 of the OSID; an entry the file lacks is left
+    ''' empty.
+    ''' </summary>
+    Public Sub GetTables(ByVal OSID As Long)
+        For n As Integer = 1 To 40
+            For Each field As TP In [Enum].GetValues(GetType(TP))
+                Table_Information(field, n) = ReadINI.sGetINI(PCM_File_Path, OSID & "." & n, field.ToString, "")
+            Next
+        Next
+    End Sub
     Public Function Get_VE_Table_Info(ByVal OSID As String) As Boolean
 
         ' With no location, every shared value is zeroed and False is returned, so callers never
