@@ -367,7 +367,7 @@ Friend Module Module1
         Dim iCount As Integer
         Dim blnReturn As Boolean
         Dim Row_Start As Integer
-        Dim FTToggle As Integer
+        Dim FTToggle As Integer = -1
         Dim FT_Max As Integer
         Dim FT_Min As Integer
 

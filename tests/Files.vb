@@ -1,0 +1,19 @@
+''' <summary>Temporary files for a test, with the program's settings files pointed at them.</summary>
+Public Module Files
+    Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "zenrovia-tests")
+
+    ''' <summary>Writes the lines to a file in the test folder and returns its path.</summary>
+    Public Function Make(name As String, ParamArray lines() As String) As String
+        Directory.CreateDirectory(Dir)
+        Dim p As String = Path.Combine(Dir, name)
+        File.WriteAllLines(p, lines)
+        Return p
+    End Function
+
+    ''' <summary>A fresh settings file for the program.</summary>
+    Public Sub FreshSettings()
+        Directory.CreateDirectory(Dir)
+        PublicVariables.s_File_Path = Path.Combine(Dir, "OpenIndex.tmf")
+        File.Delete(PublicVariables.s_File_Path)
+    End Sub
+End Module
