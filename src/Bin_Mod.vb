@@ -510,6 +510,7 @@ Module Bin_Mod
                 If cs.Length > 8 Then
                     cs = cs.Substring(cs.Length - 8, 8)
                 End If
+                cs = cs.PadLeft(8, "0"c)
 
                 ' The checksum is stored most significant byte first, starting at the
                 ' segment-start address.

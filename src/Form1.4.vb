@@ -189,7 +189,7 @@ Partial Public Class Form1
                     response = MessageBox.Show("You can only open 10 scan files at a time." + vbCrLf + vbCrLf + "Would you like to clear the list and import this one?", "Import Limit", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
 
                     If response = MsgBoxResult.Yes Then
-                        ClearData = False
+                        ClearData = True
                     Else
                         Exit Sub
                     End If
@@ -200,7 +200,7 @@ Partial Public Class Form1
                 End If
             End If
 
-            ScanDataImported = ImportScanData(newDlg.FileName, ClearData)
+            ScanDataImported = ImportScanData(newDlg.FileName, ScanLoaded And Not ClearData)
         ElseIf newDlg.FilterIndex = 2 Then
             ScanDataImported = ImportLS1MScanData(newDlg.FileName)
         ElseIf newDlg.FilterIndex = 3 Then

@@ -49,6 +49,17 @@ Public Class Dialogs
         Return Nothing
     End Function
 
+    ''' <summary>An answer for a file dialog: types the path as the file name and confirms.</summary>
+    Public Shared Function Pick(file As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim label As Label = Find(Of Label)(f, "File name:")
+                   For Each c As Control In f.Controls
+                       If TypeOf c Is ComboBox AndAlso Math.Abs(c.Top - label.Top) < 12 Then c.Text = file
+                   Next
+                   If Find(Of Button)(f, "Open") IsNot Nothing Then Find(Of Button)(f, "Open").PerformClick() Else Find(Of Button)(f, "Save").PerformClick()
+               End Sub
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Tick.Stop()
         Tick.Dispose()

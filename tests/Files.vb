@@ -16,4 +16,13 @@ Public Module Files
         PublicVariables.s_File_Path = Path.Combine(Dir, "OpenIndex.tmf")
         File.Delete(PublicVariables.s_File_Path)
     End Sub
+
+    ''' <summary>Opens the main window as Module1.Main does, on fresh settings.</summary>
+    Public Function OpenMain() As Form1
+        FreshSettings()
+        SetRanges()
+        Dim f As New Form1
+        f.Show()
+        Return f
+    End Function
 End Module
