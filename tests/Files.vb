@@ -20,9 +20,31 @@ Public Module Files
     ''' <summary>Opens the main window as Module1.Main does, on fresh settings.</summary>
     Public Function OpenMain() As Form1
         FreshSettings()
+        PublicVariables.BinaryFileLoaded = False
+        PublicVariables.BinaryFileChanged = False
+        PublicVariables.ScanLoaded = False
+        PublicVariables.MAFLoaded = False
+        PublicVariables.TimingTableImported = False
         SetRanges()
         Dim f As New Form1
         f.Show()
         Return f
     End Function
+
+    ''' <summary>Imports the files through the main window's buttons as a user does.</summary>
+    Public Sub Load(main As Form1, scan As String, Optional maf As String = Nothing, Optional ve As String = Nothing)
+        Using d As New Dialogs("OK", Dialogs.Pick(scan))
+            main.Button2.PerformClick()
+        End Using
+        If maf IsNot Nothing Then
+            Using d As New Dialogs(Dialogs.Pick(maf))
+                main.Button1.PerformClick()
+            End Using
+        End If
+        If ve IsNot Nothing Then
+            Using d As New Dialogs(Dialogs.Pick(ve))
+                main.Button6.PerformClick()
+            End Using
+        End If
+    End Sub
 End Module

@@ -1,0 +1,93 @@
+Public Class ExportTests
+
+    Public Shared Function VeTable(name As String, Optional startKpa As Integer = 20) As String
+        Dim lines As New List(Of String) From {",RPM 0,RPM 400,RPM 800,RPM 1200,RPM 1600,RPM 2000,RPM 2400,RPM 2800,RPM 3200,RPM 3600,RPM 4000,RPM 4400,RPM 4800,RPM 5200,RPM 5600,RPM 6000,RPM 6400"}
+        For kpa As Integer = startKpa To 140 Step 10
+            lines.Add("kPa " & kpa & String.Concat(Enumerable.Repeat(",50", 17)))
+        Next
+        Return Files.Make(name, lines.ToArray)
+    End Function
+
+    ''' <summary>Answers frmOptions: sets its fields, then clicks the button.</summary>
+    Private Shared Function Options(setup As Action(Of frmOptions), Optional button As String = "OK") As Action(Of Form)
+        Return Sub(f)
+                   setup(CType(f, frmOptions))
+                   Dialogs.Find(Of Button)(f, button).PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function TpsRange(low As String) As Action(Of frmOptions)
+        Return Sub(o)
+                   o.txtHitCount.Text = "1"
+                   o.chkTPS.Checked = low <> ""
+                   o.txtTPSLow.Text = low
+                   o.txtTPSHigh.Text = "100"
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub MafChangesFollowTheOptionsChosen()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
+            Dim filtered As String = Path.Combine(Files.Dir, "maf-filtered.csv")
+            Using d As New Dialogs(Options(TpsRange("90")), Dialogs.Pick(filtered), "No")
+                main.Button7.PerformClick()
+            End Using
+            Dim lines() As String = File.ReadAllLines(filtered)
+            Assert.Equal(",Grams Per Second", lines(0))
+            Assert.Equal(82, lines.Length)
+            Assert.Equal("Hertz 2500,10", lines(9))
+            Assert.Contains("The TPS Range used was from 90% to 100 %", File.ReadAllText(Path.ChangeExtension(filtered, "txt")))
+
+            Dim all As String = Path.Combine(Files.Dir, "maf-all.csv")
+            Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(all), "No")
+                main.Button7.PerformClick()
+            End Using
+            lines = File.ReadAllLines(all)
+            Assert.Equal(10.2, Val(lines(9).Split(","c)(1)), 3)
+            Assert.Equal("Hertz 1500,2", lines(1))
+            Assert.Contains("No TPS filtering was used", File.ReadAllText(Path.ChangeExtension(all, "txt")))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledOptionsWriteNothing()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
+            Dim target As String = Path.Combine(Files.Dir, "cancelled.csv")
+            File.Delete(target)
+            Using d As New Dialogs(Options(TpsRange(""), "Cancel"), Dialogs.Pick(target))
+                main.Button7.PerformClick()
+                Assert.Single(d.Seen)
+            End Using
+            Assert.True(PublicVariables.CancelOptions)
+            Assert.False(File.Exists(target))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VeChangesFollowTheOptionsChosen()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ve:=VeTable("ve.csv"))
+            Assert.True(PublicVariables.VELoaded)
+            Dim filtered As String = Path.Combine(Files.Dir, "ve-filtered.csv")
+            Using d As New Dialogs(Options(TpsRange("90")), Dialogs.Pick(filtered), "No")
+                main.Button8.PerformClick()
+            End Using
+            Dim lines() As String = File.ReadAllLines(filtered)
+            Assert.Equal(14, lines.Length)
+            Assert.All(lines.Skip(1), Sub(l) Assert.All(l.Split(","c).Skip(1), Sub(v) Assert.Equal("50", v)))
+
+            Dim all As String = Path.Combine(Files.Dir, "ve-all.csv")
+            Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(all), "No")
+                main.Button8.PerformClick()
+            End Using
+            lines = File.ReadAllLines(all)
+            Assert.Equal(14, lines.Length)
+            Assert.Contains(lines.Skip(1).SelectMany(Function(l) l.Split(","c).Skip(1)), Function(v) v <> "50")
+            main.Hide()
+        End Using
+    End Sub
+End Class
