@@ -22,7 +22,7 @@ Public Class BinaryImageTests
             Word(b, &H23000 + 2 * i, 10 * (i + 1))
         Next
         b(2) = 7 : b(&H9000) = 1 : b(&H50001) = 3
-        Dim p As String = Path.Combine(Files.Dir, "image.bin")
+        Dim p As String = Files.Target("image.bin")
         Directory.CreateDirectory(Files.Dir)
         File.WriteAllBytes(p, b)
         TableInformation.PCM_File_Path = Files.Make("pcm.ini",
@@ -118,8 +118,7 @@ Public Class BinaryImageTests
         Next
         Assert.Equal(Hex(sum), GenerateChecksum())
 
-        Dim saved As String = Path.Combine(Files.Dir, "saved.bin")
-        File.Delete(saved)
+        Dim saved As String = Files.Target("saved.bin")
         Using d As New Dialogs(Dialogs.Pick(saved), "OK")
             Save_Binary_File()
         End Using

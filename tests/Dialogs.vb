@@ -29,11 +29,13 @@ Public Class Dialogs
             Before.Add(f)
             Seen.Add(f.Text)
             Dim answer As Object = If(Answers.Count > 0, Answers.Dequeue(), "")
+            ' Answered after this tick returns, so a window that the answer opens is answered too.
+            Dim window As Form = f
             If TypeOf answer Is Action(Of Form) Then
-                CType(answer, Action(Of Form))(f)
+                f.BeginInvoke(New MethodInvoker(Sub() CType(answer, Action(Of Form))(window)))
             Else
                 Dim b As Button = Find(Of Button)(f, CStr(answer))
-                If b Is Nothing Then f.Close() Else b.PerformClick()
+                If b Is Nothing Then f.BeginInvoke(New MethodInvoker(AddressOf window.Close)) Else f.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
             End If
             Exit For
         Next

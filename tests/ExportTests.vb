@@ -29,7 +29,7 @@ Public Class ExportTests
     Public Sub MafChangesFollowTheOptionsChosen()
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
-            Dim filtered As String = Path.Combine(Files.Dir, "maf-filtered.csv")
+            Dim filtered As String = Files.Target("maf-filtered.csv")
             Using d As New Dialogs(Options(TpsRange("90")), Dialogs.Pick(filtered), "No")
                 main.Button7.PerformClick()
             End Using
@@ -39,7 +39,7 @@ Public Class ExportTests
             Assert.Equal("Hertz 2500,10", lines(9))
             Assert.Contains("The TPS Range used was from 90% to 100 %", File.ReadAllText(Path.ChangeExtension(filtered, "txt")))
 
-            Dim all As String = Path.Combine(Files.Dir, "maf-all.csv")
+            Dim all As String = Files.Target("maf-all.csv")
             Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(all), "No")
                 main.Button7.PerformClick()
             End Using
@@ -55,8 +55,7 @@ Public Class ExportTests
     Public Sub CancelledOptionsWriteNothing()
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
-            Dim target As String = Path.Combine(Files.Dir, "cancelled.csv")
-            File.Delete(target)
+            Dim target As String = Files.Target("cancelled.csv")
             Using d As New Dialogs(Options(TpsRange(""), "Cancel"), Dialogs.Pick(target))
                 main.Button7.PerformClick()
                 Assert.Single(d.Seen)
@@ -72,7 +71,7 @@ Public Class ExportTests
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ve:=VeTable("ve.csv"))
             Assert.True(PublicVariables.VELoaded)
-            Dim filtered As String = Path.Combine(Files.Dir, "ve-filtered.csv")
+            Dim filtered As String = Files.Target("ve-filtered.csv")
             Using d As New Dialogs(Options(TpsRange("90")), Dialogs.Pick(filtered), "No")
                 main.Button8.PerformClick()
             End Using
@@ -80,7 +79,7 @@ Public Class ExportTests
             Assert.Equal(14, lines.Length)
             Assert.All(lines.Skip(1), Sub(l) Assert.All(l.Split(","c).Skip(1), Sub(v) Assert.Equal("50", v)))
 
-            Dim all As String = Path.Combine(Files.Dir, "ve-all.csv")
+            Dim all As String = Files.Target("ve-all.csv")
             Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(all), "No")
                 main.Button8.PerformClick()
             End Using

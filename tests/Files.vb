@@ -10,6 +10,14 @@ Public Module Files
         Return p
     End Function
 
+    ''' <summary>The path of an output file in the test folder, removed if an earlier run left it.</summary>
+    Public Function Target(name As String) As String
+        Directory.CreateDirectory(Dir)
+        Dim p As String = Path.Combine(Dir, name)
+        File.Delete(p)
+        Return p
+    End Function
+
     ''' <summary>A fresh settings file for the program.</summary>
     Public Sub FreshSettings()
         Directory.CreateDirectory(Dir)
