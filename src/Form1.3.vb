@@ -491,10 +491,10 @@ NextLoop:
         Dim ip As Integer
         Dim thisPane As ZedGraphControl
         Dim GraphLine As Drawing.Color
-        ' Indices 0 to 81 hold at most 82 points, so the loop below needs GridRowCount - 2 to be
-        ' 81 or less.
-        Dim Intake(81) As Double
-        Dim Grams_Per_Second(81) As Double
+        ' Indices 0 to 80 hold the 81 points of a MAF table, so the loop below needs GridRowCount - 2
+        ' to be 80 or less.
+        Dim Intake(80) As Double
+        Dim Grams_Per_Second(80) As Double
         Dim HZ As Integer
 
         Dim myGraphPane As GraphPane
@@ -538,7 +538,7 @@ NextLoop:
         thisPane.IsShowPointValues = True
 
         ' HZ is raised before it is stored, so the first point is at 1500 Hz and point n is at
-        ' 1500 + 125n. Index 81 is 11625 Hz.
+        ' 1500 + 125n. Index 80 is 11500 Hz.
         HZ = 1375
 
         Try
@@ -618,7 +618,7 @@ NextLoop:
                 Me.Button8.Visible = False
                 Me.Button9.Visible = False
                 Me.Button13.Visible = True
-                GroupBox1.Visible = False
+                GroupBox1.Visible = True
                 GroupBox2.Visible = False
                 GroupBox3.Visible = False
             Case 3

@@ -59,8 +59,8 @@ Partial Public Class Form1
     Private Sub Adjust_New_Table(ByVal increase As Boolean, ByVal amount As Integer)
         Dim x As Integer
         Dim y As Integer
-        ' Only rows 1 to 15 are checked, so row 0 is never changed even when selected.
-        For x = 1 To 15
+        ' Rows 0 to 15, the 16 load rows, are checked.
+        For x = 0 To 15
             If DataGrid7.IsSelected(x) Then
                 ' Columns 0 through 20, 21 cells per row, are all shifted.
                 For y = 0 To 20

@@ -45,11 +45,11 @@ Friend Module Module1
                 ' This is probably a file name
                 If cmdArgs(a).StartsWith("/") = False Then
                     ' Once a non-switch argument appears, all arguments, switches included, are
-                    ' joined with spaces. This rejoins a path split at spaces and leaves a
-                    ' trailing space.
+                    ' joined with spaces. This rejoins a path split at spaces.
                     For b As Integer = 0 To cmdArgs.Length - 1
                         PublicVariables.OpenFileOnStart = PublicVariables.OpenFileOnStart & cmdArgs(b).ToString & " "
                     Next
+                    PublicVariables.OpenFileOnStart = PublicVariables.OpenFileOnStart.TrimEnd()
                     ' Arguments after the file name are not handled as switches.
                     Exit For
                 End If

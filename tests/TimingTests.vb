@@ -2,10 +2,10 @@ Public Class TimingTests
 
     ''' <summary>Two rows in one knocking cell (TP 20 and 40) and one clean row in another cell.</summary>
     Public Shared Function TimingScan(name As String) As String
-        Return Files.Make(name, "RPM,MAF,LTFT,STFT,MAP(kPa),Spark,KR,TP %",
-                          "2000,3000,0,0,50,26,1.5,20",
-                          "2000,3000,0,0,50,26,0,40",
-                          "3200,5000,0,0,60,30,0,50")
+        Return Files.Make(name, "RPM,MAF,LTFT,STFT,MAP(kPa),Spark,KR,TP %,MPH",
+                          "2000,3000,0,0,50,26,1.5,20,30",
+                          "2000,3000,0,0,50,26,0,40,40",
+                          "3200,5000,0,0,60,30,0,50,50")
     End Function
 
     Public Shared Function SparkTable(name As String, value As Single) As String
