@@ -1043,7 +1043,7 @@ Friend Module Module1
 
             'Loop through the scan data and calculate all cell values 
             For j = 1 To PublicVariables.ScanDataRowCount - 1
-                If Not PublicVariables.ScanData(timePID, j) = Nothing Then
+                If timePID < 1000 AndAlso Not PublicVariables.ScanData(timePID, j) = Nothing Then
                     ' Seconds are the two characters before the last ':' plus the three after it,
                     ' so "12:34:56:789" gives 56.789. Only the seconds field is used.
                     Pltim = PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") - 2, 2)

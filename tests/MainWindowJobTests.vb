@@ -199,6 +199,54 @@ Public Class MainWindowJobTests
     End Sub
 
     <Fact>
+    Public Sub MgCylTableIsExportedAndShownInTheEditGrid()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
+            Dim exported As String = Files.Target("mgcyl.csv")
+            Using d As New Dialogs(Dialogs.Pick(exported), "OK")
+                main.Button3.PerformClick()
+                Assert.Equal({"Export Mg/Cyl with Scan Data", "Export Complete"}, d.Seen)
+            End Using
+            Dim lines() As String = File.ReadAllLines(exported)
+            Assert.Equal("RPM,MAF,LTFT,STFT,MAP(kPa),Spark,KR,TP %,Actual Mg/Cyl,Mg/Cyl Cell,RPM Cell,VE,Total FT", lines(0))
+            Assert.Equal(4, lines.Length)
+            Assert.StartsWith("1500,2500,2,1,40,24,0,10,", lines(1))
+            Assert.EndsWith(",120,1400,-,3", lines(1))
+            Assert.Equal(1, main.TabControl1.SelectedIndex)
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TestingButtonWritesANewVeTableAndDebugWritesTheDiagnosticFile()
+        PublicVariables.Testing = True
+        PublicVariables.DiagProg = True
+        Try
+            Using main As Form1 = OpenMain()
+                Dim scan As String = Files.Make("iat-scan.csv", "RPM,MAF,LTFT,STFT,MAP(kPa),IAT", "1500,2500,2,1,40,30", "2000,3000,4,-1,50,30")
+                Load(main, scan, ScanAndSettingsTests.MafTable("maf.csv"))
+                Dim newVe As String = Path.Combine(Application.StartupPath, "NewVE.csv")
+                File.Delete(newVe)
+                Using d As New Dialogs("OK")
+                    main.Button5.PerformClick()
+                End Using
+                Assert.Equal(14, File.ReadAllLines(newVe).Length)
+
+                Dim diag As String = Path.Combine(Application.StartupPath, "dadiag.csv")
+                File.Delete(diag)
+                Using d As New Dialogs(New Action(Of Form)(Sub(f) CType(f, frmOptions).btnOK.PerformClick()), Dialogs.Pick(Files.Target("diag-maf.csv")), "No")
+                    main.Button7.PerformClick()
+                End Using
+                Assert.StartsWith("FT,MAF Cell,Hit Counter", File.ReadAllLines(diag)(0))
+                main.Hide()
+            End Using
+        Finally
+            PublicVariables.Testing = False
+            PublicVariables.DiagProg = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithAChangedImageAsksFirst()
         Using main As Form1 = OpenMain()
             PublicVariables.BinaryFileChanged = True
