@@ -46,6 +46,34 @@ Public Class VarianceFileTests
     End Sub
 
     <Fact>
+    Public Sub KrHistoryAndMinimumTpAreKeptInTheVarianceFile()
+        Using main As Form1 = TimingTests.OpenTiming()
+            Dim stv As String = NewVarianceFile("history.stv", "No")
+            Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                           CType(f, frmTimingOptions).txtAmount.Text = "50"
+                                                           CType(f, frmTimingOptions).btnOK.PerformClick()
+                                                       End Sub))
+                main.Button15.PerformClick()
+            End Using
+            Dim history = Function() Enumerable.Range(0, 16 * 21).Sum(Function(n) Val(ReadINI.sGetINI(stv, "Timing_Removed_For_KR", (n \ 21) & "-" & (n Mod 21), "0")))
+            Assert.Equal(0.75, history(), 3)
+            Using d As New Dialogs("Yes", "OK")
+                main.MenuItem28.PerformClick()
+            End Using
+            Assert.Equal(0.0, history())
+
+            Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                           CType(f, SetMinKRTPS).ComboBox1.SelectedIndex = 4
+                                                           CType(f, SetMinKRTPS).Button1.PerformClick()
+                                                       End Sub))
+                main.MenuItem36.PerformClick()
+            End Using
+            Assert.Equal("5", ReadINI.sGetINI(stv, "Main", "Min_KR_TPS", "1"))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheMbtsQuestionStops()
         Dim before As String = PublicVariables.Config_File_Path
         Dim stv As String = Files.Target("stopped.stv")
