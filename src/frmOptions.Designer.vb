@@ -306,21 +306,21 @@ Partial Class frmOptions
         '
         'btnOK
         '
-        Me.btnOK.Location = New System.Drawing.Point(186, 402)
+        Me.btnOK.Location = New System.Drawing.Point(276, 402)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(75, 23)
         Me.btnOK.Text = "OK"
         '
         'btnCancel
         '
-        Me.btnCancel.Location = New System.Drawing.Point(267, 402)
+        Me.btnCancel.Location = New System.Drawing.Point(357, 402)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(75, 23)
         Me.btnCancel.Text = "Cancel"
         '
         'frmOptions
         '
-        Me.ClientSize = New System.Drawing.Size(350, 432)
+        Me.ClientSize = New System.Drawing.Size(440, 432)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.chkMafFreq, Me.txtLowFreq, Me.txtHighFreq, Me.chkSTFT, Me.chkFuelCell, Me.chkCell0, Me.chkCell1, Me.chkCell2, Me.chkCell3, Me.chkCell4, Me.chkTPS, Me.txtTPSLow, Me.txtTPSHigh, Me.chkAdvFuelCell, Me.txtAdvFuelCell, Me.lblAdvTPS, Me.txtAdvTPSLow, Me.txtAdvTPSHigh, Me.chkAirFuel, Me.txtAFLow, Me.txtAFHigh, Me.chkVarience, Me.txtVarLow, Me.txtVarHigh, Me.lblHitCount, Me.txtHitCount, Me.lblModifier, Me.txtModifier, Me.chkUsePE, Me.chkCloseCell, Me.chkBlend, Me.chkContinue, Me.chkVariableTrim, Me.chkShowVEDetails, Me.btnOK, Me.btnCancel})
         Me.AcceptButton = Me.btnOK
         Me.CancelButton = Me.btnCancel
