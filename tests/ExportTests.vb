@@ -86,6 +86,18 @@ Public Class ExportTests
             lines = File.ReadAllLines(all)
             Assert.Equal(14, lines.Length)
             Assert.Contains(lines.Skip(1).SelectMany(Function(l) l.Split(","c).Skip(1)), Function(v) v <> "50")
+
+            Dim details As Action(Of frmOptions) = Sub(o)
+                                                       TpsRange("")(o)
+                                                       o.chkShowVEDetails.Checked = True
+                                                   End Sub
+            Using d As New Dialogs(Options(details), Dialogs.Pick(Files.Target("ve-details.csv")), "No", "OK")
+                main.Button8.PerformClick()
+                Assert.Equal("VE Details", d.Seen.Last())
+            End Using
+            Assert.Equal(1, main.TabControl1.SelectedIndex)
+            Assert.Equal(PublicVariables.VEDetailsPath, main.DataGrid2.CaptionText)
+            PublicVariables.ShowVEDetails = False
             main.Hide()
         End Using
     End Sub
