@@ -4,16 +4,24 @@
 ''' </summary>
 Public Class frmCustGridOptions
 
+    ''' <summary>The choices of PIDDataFormat 1 to 4 and of ScanDataToUse 1 to 3.</summary>
+    Private ReadOnly Property Formats() As RadioButton()
+        Get
+            Return New RadioButton() {rbFormat1, rbFormat2, rbFormat3, rbFormat4}
+        End Get
+    End Property
+    Private ReadOnly Property Filters() As RadioButton()
+        Get
+            Return New RadioButton() {rbFilter1, rbFilter2, rbFilter3}
+        End Get
+    End Property
+
     Private Sub frmCustGridOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Formats() As RadioButton = {rbFormat1, rbFormat2, rbFormat3, rbFormat4}
-        Dim Filters() As RadioButton = {rbFilter1, rbFilter2, rbFilter3}
         Formats(PIDDataFormat - 1).Checked = True
         Filters(ScanDataToUse - 1).Checked = True
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim Formats() As RadioButton = {rbFormat1, rbFormat2, rbFormat3, rbFormat4}
-        Dim Filters() As RadioButton = {rbFilter1, rbFilter2, rbFilter3}
         For i As Integer = 0 To 3
             If Formats(i).Checked Then PIDDataFormat = i + 1 : strPIDFormat = Formats(i).Text
         Next

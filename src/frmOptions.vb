@@ -4,9 +4,14 @@
 ''' </summary>
 Public Class frmOptions
 
-    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Cells() As CheckBox = {chkCell0, chkCell1, chkCell2, chkCell3, chkCell4}
+    ''' <summary>The check boxes of fuel trim cells 0 to 4, in the order of FTCellRange.</summary>
+    Private ReadOnly Property Cells() As CheckBox()
+        Get
+            Return New CheckBox() {chkCell0, chkCell1, chkCell2, chkCell3, chkCell4}
+        End Get
+    End Property
 
+    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         chkMafFreq.Checked = MafFreqOptionActive
         txtLowFreq.Text = LowFreqRange.ToString
         txtHighFreq.Text = HighFreqRange.ToString
@@ -52,8 +57,6 @@ Public Class frmOptions
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim Cells() As CheckBox = {chkCell0, chkCell1, chkCell2, chkCell3, chkCell4}
-
         MafFreqOptionActive = chkMafFreq.Checked
         LowFreqRange = Val(txtLowFreq.Text)
         HighFreqRange = Val(txtHighFreq.Text)
