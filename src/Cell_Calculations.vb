@@ -157,8 +157,8 @@ Done:
     End Function
 
     ''' <summary>
-    ''' Location is the hertz offset from MAF axis row icounter. Below 1 the row before icounter is
-    ''' read, so icounter must then be at least 1.
+    ''' Location is the hertz offset from MAF axis row icounter. Below 1 the value steps down from
+    ''' row icounter toward the row before it, so icounter must then be at least 1.
     ''' </summary>
     Public Function GetActualGramsPerSecond(ByVal icounter As Integer, ByVal Location As Single) As Single
 
@@ -182,7 +182,7 @@ Done:
         ' Both ends of the loop count, so it passes Location + 1 times. Cells 20 and 45 give a
         ' step of 0.2, and Location 10 then gives 20 + 11 × 0.2 = 22.2.
         DivideBy = (HighCellValue - LowCellValue) / 125
-        Result = LowCellValue
+        Result = If(MultiBy > 0, LowCellValue, HighCellValue)
 
         For Counter = 0 To Location Step MultiBy
             If MultiBy > 0 Then

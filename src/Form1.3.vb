@@ -425,7 +425,6 @@ NextLoop:
 
         Dim centerHorz As Integer
         Me.Height = 560
-        Me.Width = 750
         Me.Refresh()
 
         ' All three group boxes share one position. The tab handler keeps at most one of them
@@ -688,7 +687,7 @@ NextLoop:
 
     End Sub
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-        FillTheGrid(CSVPath)
+        EditFileInGrid(CSVPath)
     End Sub
     ''' <summary>
     ''' Closing this form ends the whole application.

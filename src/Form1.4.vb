@@ -180,7 +180,6 @@ Partial Public Class Form1
         ' 10-file limit. LS1M and AutoTap imports take no clear flag.
         If newDlg.FilterIndex = 1 Then
             ClearData = False
-            EnableMenus(False)
 
             If ScanLoaded = True Then
                 ClearData = False
@@ -200,6 +199,7 @@ Partial Public Class Form1
                 End If
             End If
 
+            EnableMenus(False)
             ScanDataImported = ImportScanData(newDlg.FileName, ScanLoaded And Not ClearData)
         ElseIf newDlg.FilterIndex = 2 Then
             ScanDataImported = ImportLS1MScanData(newDlg.FileName)

@@ -72,6 +72,7 @@ Partial Public Class Form1
                 Next
             End If
         Next
+        DataGrid7.Refresh()
     End Sub
 
     ''' <summary>

@@ -36,7 +36,7 @@ Friend Module Module1
                     MessageBox.Show("There are 5 command line options for use with this program." & vbCrLf & vbCrLf & _
                     "/? - Displays what you are reading now..." & vbCrLf & vbCrLf & _
                     "/testing - Adds a button to test different routines - creates a new VE table (Requires MAF data)" & vbCrLf & vbCrLf & _
-                    "/diagprog - This will output another text file when running a MAF correction" & _
+                    "/debug - This will output another text file when running a MAF correction" & _
                     vbCrLf & "     that displays additional information on each value in the calculated array" & vbCrLf & vbCrLf & _
                     "/vta_value=xxx  this is the amount of modification to use when enabling Variable Fuel Trim Modifications" & vbCrLf & vbCrLf & _
                     "<File Name>  This will open a .csv file in the edit grid when the program starts.")
@@ -44,9 +44,9 @@ Friend Module Module1
 
                 ' This is probably a file name
                 If cmdArgs(a).StartsWith("/") = False Then
-                    ' Once a non-switch argument appears, all arguments, switches included, are
-                    ' joined with spaces. This rejoins a path split at spaces.
-                    For b As Integer = 0 To cmdArgs.Length - 1
+                    ' Once a non-switch argument appears, it and the arguments after it are joined
+                    ' with spaces. This rejoins a path split at spaces.
+                    For b As Integer = a To cmdArgs.Length - 1
                         PublicVariables.OpenFileOnStart = PublicVariables.OpenFileOnStart & cmdArgs(b).ToString & " "
                     Next
                     PublicVariables.OpenFileOnStart = PublicVariables.OpenFileOnStart.TrimEnd()
@@ -369,7 +369,7 @@ Friend Module Module1
         Dim Row_Start As Integer
         Dim FTToggle As Integer = -1
         Dim FT_Max As Integer
-        Dim FT_Min As Integer
+        Dim FT_Min As Integer = Integer.MaxValue
 
         ' Appended rows start at ScanDataRowCount, which an import leaves at the blank row just
         ' after the last data row, so the new rows follow on directly.
@@ -1151,11 +1151,10 @@ Friend Module Module1
             Next
             If I15 = True Then
                 ' GridColumnCount is the last column index. With 20 scan columns (last index 19),
-                ' adding 5 gives 24, which is i + 4 with i = 20. This assumes GridColumnCount
-                ' equals ScanDataColumnCount on entry.
-                PublicVariables.GridColumnCount = PublicVariables.GridColumnCount + 6
+                ' adding 5 gives 24, which is i + 4 with i = 20.
+                PublicVariables.GridColumnCount = PublicVariables.ScanDataColumnCount + 6
             Else
-                PublicVariables.GridColumnCount = PublicVariables.GridColumnCount + 5
+                PublicVariables.GridColumnCount = PublicVariables.ScanDataColumnCount + 5
             End If
             fs.Close()
         Catch ex As Exception
@@ -2339,8 +2338,8 @@ skiphit:
             Pr = "kPa " & ((bSD + 2) * 10)
             If PublicVariables.ShowVEDetails Then ers = "kPa " & ((bSD + 2) * 10)
             For Tp = 0 To 16
-                ' A HitCountOption of 0 also lets empty cells through, where 0/0 gives NaN.
-                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption Then
+                ' A cell with no hits keeps its table value, whatever the HitCountOption.
+                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption And myArray(0, bSD, Tp) > 0 Then
                     FTave = myArray(1, bSD, Tp) / myArray(0, bSD, Tp)
                     myArray(3, bSD, Tp) = FTave
                     ers = ers & "," & myArray(3, bSD, Tp).ToString
@@ -2657,7 +2656,7 @@ skiphit:
             Else
                 If mapValue >= 140 Then
                     selct = 140
-                    kpaRow = 12
+                    kpaRow = 14
                 End If
             End If
 
@@ -2816,7 +2815,7 @@ skiphit:
             Pr = "kPa " & (bSD * 10)
             If PublicVariables.ShowVEDetails Then ers = "kPa " & (bSD * 10)
             For Tp = 0 To 16
-                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption Then
+                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption And myArray(0, bSD, Tp) > 0 Then
                     FTave = myArray(1, bSD, Tp) / myArray(0, bSD, Tp)
                     myArray(3, bSD, Tp) = FTave
                     ers = ers & "," & myArray(3, bSD, Tp).ToString

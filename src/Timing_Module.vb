@@ -191,6 +191,7 @@ Add_KR_Data:
         Dim LTFTColumn As Integer = 1000
         Dim RowNumber As Integer
         Dim ColVal As Integer
+        Dim MinKRTPS As Single = Val(ReadINI.sGetINI(Config_File_Path, "Main", "Min_KR_TPS", "1"))
 
         ' Column indexes stay at 1000 when a PID is not in the scan, and later code tests for <
         ' 100 or = 1000 to decide whether it is present. If a name repeats, the last matching
@@ -276,7 +277,7 @@ Add_KR_Data:
             ' AndAlso stops the TP cell from being read when the TP column was not found (index
             ' 1000). The TP filter only affects KR sampling, not the spark, MPH or TP averages
             ' below.
-            If Not (spk_SkipLowTP = True And TpsColumn < 100 AndAlso Val(ScanData(TpsColumn, RowNumber)) < 1) Then
+            If Not (spk_SkipLowTP = True And TpsColumn < 100 AndAlso Val(ScanData(TpsColumn, RowNumber)) < MinKRTPS) Then
                 ' Zero KR rows are not counted, so layer 0 averages only the knock events. Samples
                 ' 0, 2 and 4 in one cell give 3, not 2, and layer 1 holds 4.
                 If Not Val(ScanData(KRColumn, RowNumber)) = 0 Then
@@ -586,7 +587,6 @@ Add_KR_Data:
                 If Not Spark_Data(mgcylcell, recell, 1) = 0 Then
 
                     If Add_With_KR = True Then
-                        Spark_Data(mgcylcell, recell, 4) = Spark_Data(mgcylcell, recell, 3) + Timing_To_Add
                         Spark_Data(mgcylcell, recell, 4) = Spark_Data(mgcylcell, recell, 4) + Timing_To_Add
                     End If
                 Else
@@ -649,6 +649,7 @@ Add_KR_Data:
             Mgcyl = 80
             For MGCylCell = 0 To 15
                 Displayed_Msg = ImportedTable(MGCylCell, 0).ToString
+                Stock_Spark_Timing_Array(MGCylCell, 0, 0) = ImportedTable(MGCylCell, 0)
                 For REcell = 1 To 20
                     Displayed_Msg = Displayed_Msg & "," & ImportedTable(MGCylCell, REcell)
                     Stock_Spark_Timing_Array(MGCylCell, REcell, 0) = ImportedTable(MGCylCell, REcell)
@@ -679,6 +680,7 @@ Add_KR_Data:
                 Mgcyl = 80
                 For MGCylCell = 0 To 15
                     Displayed_Msg = ImportedTable(MGCylCell, 0).ToString
+                    Stock_Spark_Timing_Array(MGCylCell, 0, 1) = ImportedTable(MGCylCell, 0)
                     For REcell = 1 To 20
                         Displayed_Msg = Displayed_Msg & "," & ImportedTable(MGCylCell, REcell)
                         Stock_Spark_Timing_Array(MGCylCell, REcell, 1) = ImportedTable(MGCylCell, REcell)
@@ -692,9 +694,6 @@ Add_KR_Data:
                 Dim total As String
                 For MGCylCell = 0 To 15
                     For REcell = 0 To 20
-                        ' Column 0 of both layers is never filled, because the copy loops start at
-                        ' 1. Its difference is therefore 0 and its variance is always written as
-                        ' 0.
                         Diffrence = Stock_Spark_Timing_Array(MGCylCell, REcell, 1) - Stock_Spark_Timing_Array(MGCylCell, REcell, 0)
                         If Diffrence = 0 Then
                             Varience = 0

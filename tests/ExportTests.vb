@@ -16,9 +16,9 @@ Public Class ExportTests
                End Sub
     End Function
 
-    Private Shared Function TpsRange(low As String) As Action(Of frmOptions)
+    Private Shared Function TpsRange(low As String, Optional hits As String = "1") As Action(Of frmOptions)
         Return Sub(o)
-                   o.txtHitCount.Text = "1"
+                   o.txtHitCount.Text = hits
                    o.chkTPS.Checked = low <> ""
                    o.txtTPSLow.Text = low
                    o.txtTPSHigh.Text = "100"
@@ -47,6 +47,41 @@ Public Class ExportTests
             Assert.Equal(10.2, Val(lines(9).Split(","c)(1)), 3)
             Assert.Equal("Hertz 1500,2", lines(1))
             Assert.Contains("No TPS filtering was used", File.ReadAllText(Path.ChangeExtension(all, "txt")))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VeCellsWithoutHitsKeepTheirValueAtHitCountZero()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ve:=VeTable("ve.csv"))
+            Dim exported As String = Files.Target("ve-zero-hits.csv")
+            Using d As New Dialogs(Options(TpsRange("", "0")), Dialogs.Pick(exported), "No")
+                main.Button8.PerformClick()
+            End Using
+            Assert.DoesNotContain("NaN", File.ReadAllText(exported))
+            Assert.Equal("kPa 20" & String.Concat(Enumerable.Repeat(",50", 17)), File.ReadAllLines(exported)(1))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MapAbove140LandsInTheKpa140RowOfTheZeroKpaTable()
+        Using main As Form1 = OpenMain()
+            Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                           CType(f, frmVESelect).rbStart0.Checked = True
+                                                           CType(f, frmVESelect).btnOK.PerformClick()
+                                                       End Sub))
+                main.MenuItem38.PerformClick()
+            End Using
+            Load(main, Files.Make("map145.csv", "RPM,MAF,LTFT,STFT,MAP(kPa)", "2000,3000,10,0,145"), ve:=VeTable("ve0.csv", 0))
+            Dim exported As String = Files.Target("ve0-changes.csv")
+            Using d As New Dialogs(Options(TpsRange("", "0")), Dialogs.Pick(exported), "No")
+                main.Button8.PerformClick()
+            End Using
+            Dim lines() As String = File.ReadAllLines(exported)
+            Assert.Equal("55", lines(15).Split(","c)(6))
+            Assert.Equal("50", lines(13).Split(","c)(6))
             main.Hide()
         End Using
     End Sub

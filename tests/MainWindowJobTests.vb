@@ -183,11 +183,13 @@ Public Class MainWindowJobTests
     <Fact>
     Public Sub StartUpOptionsShowTheVeButtonAndOpenTheFileGiven()
         PublicVariables.Testing = True
+        PublicVariables.GraphCount = 0
         PublicVariables.OpenFileOnStart = ScanAndSettingsTests.MafTable("on-start.csv")
         Try
             Using main As Form1 = OpenMain()
                 Assert.EndsWith("Testing...", main.Text)
                 Assert.True(main.Button5.Visible)
+                Assert.True(main.Button5.Right < main.GroupBox1.Left)
                 Assert.Equal(1, main.TabControl1.SelectedIndex)
                 Assert.Equal(81, CType(main.DataGrid2.DataSource, DataTable).Rows.Count)
                 main.Hide()
@@ -213,6 +215,95 @@ Public Class MainWindowJobTests
             Assert.StartsWith("1500,2500,2,1,40,24,0,10,", lines(1))
             Assert.EndsWith(",120,1400,-,3", lines(1))
             Assert.Equal(1, main.TabControl1.SelectedIndex)
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFileNamedAfterASwitchOpensAtStartUp()
+        ScanAndSettingsTests.MafTable("after-switch.csv")
+        Files.FreshSettings()
+        PublicVariables.GraphCount = 0
+        Dim before As String = Environment.CurrentDirectory
+        Dim caption As String = Nothing
+        ' Each time the program waits for input, an open message is closed, else the main window
+        ' is closed as a user closes it.
+        Dim leave As EventHandler = Sub(s, e)
+                                        Dim main As Form1 = Application.OpenForms.OfType(Of Form1)().Single()
+                                        Dim message As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible)
+                                        If message IsNot Nothing Then
+                                            message.Close()
+                                        Else
+                                            caption = main.DataGrid2.CaptionText
+                                            main.Close()
+                                        End If
+                                    End Sub
+        Environment.CurrentDirectory = Files.Dir
+        AddHandler Application.Idle, leave
+        Try
+            Module1.Main({"/debug", "after-switch.csv"})
+            Assert.True(PublicVariables.DiagProg)
+            Assert.Equal("after-switch.csv", caption)
+        Finally
+            RemoveHandler Application.Idle, leave
+            Environment.CurrentDirectory = before
+            PublicVariables.DiagProg = False
+            PublicVariables.OpenFileOnStart = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CancellingASecondImportLeavesTheMenusOn()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("first-scan.csv"))
+            Using d As New Dialogs("OK", Dialogs.Pick(ScanAndSettingsTests.PowrTunerScan("second-scan.csv")), "Cancel")
+                main.Button2.PerformClick()
+            End Using
+            Assert.Equal(4, PublicVariables.ScanDataRowCount)
+            Assert.All({main.MenuItem1, main.MenuItem4, main.MenuItem11, main.MenuItem19, main.MenuItem50}, Sub(m) Assert.True(m.Enabled))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReloadFileReadsTheFileAgain()
+        Using main As Form1 = OpenMain()
+            PublicVariables.GraphCount = 0
+            Dim grid As String = ScanAndSettingsTests.MafTable("reloaded.csv")
+            main.EditFileInGrid(grid)
+            File.WriteAllText(grid, File.ReadAllText(grid).Replace("Hertz 1500,2", "Hertz 1500,7"))
+            Using d As New Dialogs("Yes")
+                main.Button11.PerformClick()
+            End Using
+            Assert.Equal("7", CStr(main.DataGrid2(0, 1)))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondMgCylExportIsShownInTheEditGridToo()
+        Using main As Form1 = OpenMain()
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
+            For Each name As String In {"first-mgcyl.csv", "second-mgcyl.csv"}
+                main.TabControl1.SelectedIndex = 0
+                Using d As New Dialogs(Dialogs.Pick(Files.Target(name)), "OK")
+                    main.Button3.PerformClick()
+                    Assert.Equal({"Export Mg/Cyl with Scan Data", "Export Complete"}, d.Seen)
+                End Using
+            Next
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MgCylOfAReadingJustBelowAMafRowLiesBetweenTheTwoRows()
+        Using main As Form1 = OpenMain()
+            Load(main, Files.Make("below-row.csv", "RPM,MAF,LTFT,MAP(kPa)", "1500,2490,2,40"), ScanAndSettingsTests.MafTable("maf.csv"))
+            Dim exported As String = Files.Target("below-row-mgcyl.csv")
+            Using d As New Dialogs(Dialogs.Pick(exported), "OK")
+                main.Button3.PerformClick()
+            End Using
+            Assert.Equal(132.16, Val(File.ReadAllLines(exported)(1).Split(","c)(4)), 2)
             main.Hide()
         End Using
     End Sub

@@ -32,6 +32,18 @@ Public Class ScanAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub FuelTrimCellsOneToFiveAreShiftedWithoutAWarning()
+        ' The shift applies to the Edit Grid's data too, which an earlier test may have left as text.
+        Array.Clear(PublicVariables.GridData, 0, PublicVariables.GridData.Length)
+        Using d As New Dialogs()
+            Assert.True(ImportScanData(Files.Make("ftcell.csv", "RPM,MAF,LTFT,MAP(kPa),FT Cell", "1500,2500,2,40,1", "2000,3000,4,50,5")))
+            Assert.Empty(d.Seen)
+        End Using
+        Assert.True(PublicVariables.FuelCellFilterEnabled)
+        Assert.Equal({"0", "4"}, {PublicVariables.ScanData(4, 1), PublicVariables.ScanData(4, 2)})
+    End Sub
+
+    <Fact>
     Public Sub ScanWithoutLtftEnablesNeitherMafNorVe()
         Assert.True(ImportScanData(Files.Make("nofuel.csv", "RPM,MAF,MAP(kPa)", "1500,2500,40")))
         Assert.False(PublicVariables.MAFEnabled)

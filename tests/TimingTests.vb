@@ -41,10 +41,11 @@ Public Class TimingTests
         Return Nothing
     End Function
 
-    Private Shared Function Timing(amount As String, Optional rpmHigh As String = "6400") As Action(Of Form)
+    Private Shared Function Timing(amount As String, Optional rpmHigh As String = "6400", Optional withKR As Boolean = False) As Action(Of Form)
         Return Sub(f)
                    Dim t As frmTimingOptions = CType(f, frmTimingOptions)
                    t.txtAmount.Text = amount
+                   t.chkAddWithKR.Checked = withKR
                    t.chkLimiter.Checked = False
                    t.chkSkipNonScanned.Checked = True
                    t.txtRPMHigh.Text = rpmHigh
@@ -79,6 +80,21 @@ Public Class TimingTests
                 main.Button15.PerformClick()
             End Using
             Assert.Equal(24.0!, Spark_Data(k(0), k(1), 4))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddTimingWithKrAddsTheAmountOnceToTheWorkingValue()
+        Using main As Form1 = OpenTiming()
+            Dim k() As Integer = Cell(True)
+            Using d As New Dialogs(Timing("50"))
+                main.Button15.PerformClick()
+            End Using
+            Using d As New Dialogs(Timing("1", withKR:=True))
+                main.Button19.PerformClick()
+            End Using
+            Assert.Equal(24.25!, Spark_Data(k(0), k(1), 4))
             main.Hide()
         End Using
     End Sub

@@ -24,7 +24,7 @@ Public Class VarianceFileTests
             End Using
             Dim lines() As String = File.ReadAllLines(mbts)
             Assert.Equal(17, lines.Length)
-            Assert.Equal("Mg/Cylinder 80,24," & String.Join(",", Enumerable.Repeat("30", 20)), lines(1))
+            Assert.Equal("Mg/Cylinder 80," & String.Join(",", Enumerable.Repeat("30", 21)), lines(1))
             main.Hide()
         End Using
     End Sub
@@ -69,6 +69,26 @@ Public Class VarianceFileTests
                 main.MenuItem36.PerformClick()
             End Using
             Assert.Equal("5", ReadINI.sGetINI(stv, "Main", "Min_KR_TPS", "1"))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KrRowsUnderTheStoredMinimumTpAreLeftOut()
+        Using main As Form1 = TimingTests.OpenTiming()
+            Dim knocking As Integer = Cell_Calculations.GetSparkMgCylCell(2000, 3000, 4)
+            Assert.Equal(1.5!, Spark_Data(knocking, 8, 1))
+            PublicVariables.Config_File_Path = Files.Target("min-tp.stv")
+            Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                           CType(f, SetMinKRTPS).ComboBox1.SelectedIndex = 24
+                                                           CType(f, SetMinKRTPS).Button1.PerformClick()
+                                                       End Sub))
+                main.MenuItem36.PerformClick()
+            End Using
+            Using d As New Dialogs("Yes", "OK", "No")
+                main.Button21.PerformClick()
+            End Using
+            Assert.Equal(0.0!, Spark_Data(knocking, 8, 1))
             main.Hide()
         End Using
     End Sub
