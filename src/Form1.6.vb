@@ -673,11 +673,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
-        Button3.PerformClick()
+        b_Export_MgCyl_Table()
     End Sub
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
-        Button7.PerformClick()
+        b_Export_MAF_Changes()
 
 
     End Sub

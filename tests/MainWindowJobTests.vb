@@ -281,13 +281,12 @@ Public Class MainWindowJobTests
     End Sub
 
     <Fact>
-    Public Sub ASecondMgCylExportIsShownInTheEditGridToo()
+    Public Sub ASecondMgCylExportFromTheExportMenuIsShownInTheEditGridToo()
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
             For Each name As String In {"first-mgcyl.csv", "second-mgcyl.csv"}
-                main.TabControl1.SelectedIndex = 0
                 Using d As New Dialogs(Dialogs.Pick(Files.Target(name)), "OK")
-                    main.Button3.PerformClick()
+                    main.MenuItem12.PerformClick()
                     Assert.Equal({"Export Mg/Cyl with Scan Data", "Export Complete"}, d.Seen)
                 End Using
             Next
