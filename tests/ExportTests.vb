@@ -68,12 +68,7 @@ Public Class ExportTests
     <Fact>
     Public Sub MapAbove140LandsInTheKpa140RowOfTheZeroKpaTable()
         Using main As Form1 = OpenMain()
-            Using d As New Dialogs(New Action(Of Form)(Sub(f)
-                                                           CType(f, frmVESelect).rbStart0.Checked = True
-                                                           CType(f, frmVESelect).btnOK.PerformClick()
-                                                       End Sub))
-                main.MenuItem38.PerformClick()
-            End Using
+            VarianceFileTests.VeRowsFromZero(main)
             Load(main, Files.Make("map145.csv", "RPM,MAF,LTFT,STFT,MAP(kPa)", "2000,3000,10,0,145"), ve:=VeTable("ve0.csv", 0))
             Dim exported As String = Files.Target("ve0-changes.csv")
             Using d As New Dialogs(Options(TpsRange("", "0")), Dialogs.Pick(exported), "No")

@@ -12,6 +12,26 @@ Public Class VarianceFileTests
         Return stv
     End Function
 
+    ''' <summary>Tools > Set Minimum TP% for KR data, choosing the entry at the index.</summary>
+    Private Shared Sub SetMinimumTp(main As Form1, index As Integer)
+        Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                       CType(f, SetMinKRTPS).ComboBox1.SelectedIndex = index
+                                                       CType(f, SetMinKRTPS).Button1.PerformClick()
+                                                   End Sub))
+            main.MenuItem36.PerformClick()
+        End Using
+    End Sub
+
+    ''' <summary>Tools > Set VE Table kPa Range, choosing rows from 0 kPa.</summary>
+    Public Shared Sub VeRowsFromZero(main As Form1)
+        Using d As New Dialogs(New Action(Of Form)(Sub(f)
+                                                       CType(f, frmVESelect).rbStart0.Checked = True
+                                                       CType(f, frmVESelect).btnOK.PerformClick()
+                                                   End Sub))
+            main.MenuItem38.PerformClick()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub MbtsTableIsTheWorkingTableScaledByTheStoredVariance()
         Using main As Form1 = TimingTests.OpenTiming()
@@ -62,12 +82,7 @@ Public Class VarianceFileTests
             End Using
             Assert.Equal(0.0, history())
 
-            Using d As New Dialogs(New Action(Of Form)(Sub(f)
-                                                           CType(f, SetMinKRTPS).ComboBox1.SelectedIndex = 4
-                                                           CType(f, SetMinKRTPS).Button1.PerformClick()
-                                                       End Sub))
-                main.MenuItem36.PerformClick()
-            End Using
+            SetMinimumTp(main, 4)
             Assert.Equal("5", ReadINI.sGetINI(stv, "Main", "Min_KR_TPS", "1"))
             main.Hide()
         End Using
@@ -79,12 +94,7 @@ Public Class VarianceFileTests
             Dim knocking As Integer = Cell_Calculations.GetSparkMgCylCell(2000, 3000, 4)
             Assert.Equal(1.5!, Spark_Data(knocking, 8, 1))
             PublicVariables.Config_File_Path = Files.Target("min-tp.stv")
-            Using d As New Dialogs(New Action(Of Form)(Sub(f)
-                                                           CType(f, SetMinKRTPS).ComboBox1.SelectedIndex = 24
-                                                           CType(f, SetMinKRTPS).Button1.PerformClick()
-                                                       End Sub))
-                main.MenuItem36.PerformClick()
-            End Using
+            SetMinimumTp(main, 24)
             Using d As New Dialogs("Yes", "OK", "No")
                 main.Button21.PerformClick()
             End Using
@@ -114,12 +124,7 @@ Public Class VarianceFileTests
         Using main As Form1 = OpenMain()
             Assert.True(ImportVETable(ExportTests.VeTable("ve20.csv")))
             Assert.Equal(50.0!, PublicVariables.VETable(12, 16))
-            Using d As New Dialogs(New Action(Of Form)(Sub(f)
-                                                           CType(f, frmVESelect).rbStart0.Checked = True
-                                                           CType(f, frmVESelect).btnOK.PerformClick()
-                                                       End Sub))
-                main.MenuItem38.PerformClick()
-            End Using
+            VeRowsFromZero(main)
             Assert.Equal("0", ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "VE_Start_Value", "20"))
             Assert.True(ImportVETable(ve0))
             Assert.Equal(0.0!, PublicVariables.VETable(0, 0))
