@@ -244,7 +244,7 @@ Add_KR_Data:
         ' This question is asked on every call while the scan has a TP column. The answer is kept
         ' in spk_SkipLowTP for later runs.
         If TpsColumn < 100 Then
-            Result = MessageBox.Show("When calculating KR per cell, do you want to exclude cell from" & vbNewLine & "the scan data where the TP is less than " & ReadINI.sGetINI(Config_File_Path, "Main", "Min_KR_TPS", "1") & "%?" & vbNewLine & vbNewLine & "This could help reduce unwanted adjustments for KR during decell.", "KR Filter", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            Result = MessageBox.Show("When calculating KR per cell, do you want to exclude cell from" & vbNewLine & "the scan data where the TP is less than " & MinKRTPS & "%?" & vbNewLine & vbNewLine & "This could help reduce unwanted adjustments for KR during decell.", "KR Filter", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If Result = Windows.Forms.DialogResult.Yes Then
                 spk_SkipLowTP = True
             Else
