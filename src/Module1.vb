@@ -98,11 +98,12 @@ Friend Module Module1
 
     End Function
     ''' <summary>
-    ''' Subtracts one from the FT Cell column of every row, in both ScanData and GridData so the two
-    ''' stay in step. This maps cells 1 to 5 onto the 0 to 4 that FTCellRange uses. When MinFTC is
-    ''' below 1 it warns and turns the fuel cell filter off, but still shifts.
+    ''' Subtracts one from the FT Cell column of the rows that this import read, from FirstRow on, in
+    ''' both ScanData and GridData so the two stay in step. This maps cells 1 to 5 onto the 0 to 4 that
+    ''' FTCellRange uses. When MinFTC is below 1 it warns and turns the fuel cell filter off, but still
+    ''' shifts.
     ''' </summary>
-    Public Sub ModifyScanFuelCell(ByVal MaxFTC As Integer, ByVal MinFTC As Integer, ByVal FTCol As Integer)
+    Public Sub ModifyScanFuelCell(ByVal MaxFTC As Integer, ByVal MinFTC As Integer, ByVal FTCol As Integer, ByVal FirstRow As Integer)
         If MinFTC < 1 Then
             MessageBox.Show("There is a problem with the scan data." & vbCrLf & _
                 vbCrLf & "There are some lines in the scan with a fuel trim cell less than 0 (" & _
@@ -114,8 +115,8 @@ Friend Module Module1
             PublicVariables.FuelCellFilterEnabled = False
         End If
 
-        ' Row 0 is the header, so the shift starts at row 1.
-        For a As Long = 1 To PublicVariables.ScanDataRowCount
+        ' Rows before FirstRow were read, and shifted if needed, by an earlier import.
+        For a As Long = FirstRow To PublicVariables.ScanDataRowCount
             PublicVariables.ScanData(FTCol, a) = PublicVariables.ScanData(FTCol, a) - 1
             PublicVariables.GridData(FTCol, a) = PublicVariables.GridData(FTCol, a) - 1
         Next
@@ -525,7 +526,7 @@ Friend Module Module1
             PublicVariables.GridRowCount = j
             ' A log whose fuel trim cells go above 4 is shifted down by one.
             If Val(FT_Max) > 4 Then
-                ModifyScanFuelCell(FT_Max, FT_Min, FTToggle)
+                ModifyScanFuelCell(FT_Max, FT_Min, FTToggle, Row_Start)
             End If
         Catch ex As Exception
             MsgBox("There was an error reading the scan data from:" & vbCrLf & PathToTable & _

@@ -44,6 +44,18 @@ Public Class ScanAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub AppendedOneToFiveLogShiftsOnlyItsOwnCells()
+        Array.Clear(PublicVariables.GridData, 0, PublicVariables.GridData.Length)
+        Dim log As String = Files.Make("ftappend.csv", "RPM,MAF,LTFT,MAP(kPa),FT Cell", "1500,2500,2,40,1", "2000,3000,4,50,5")
+        Using d As New Dialogs()
+            Assert.True(ImportScanData(log))
+            Assert.True(ImportScanData(log, True))
+            Assert.Empty(d.Seen)
+        End Using
+        Assert.Equal({"0", "4", "0", "4"}, {1, 2, 3, 4}.Select(Function(r) PublicVariables.ScanData(4, r)))
+    End Sub
+
+    <Fact>
     Public Sub ScanWithoutLtftEnablesNeitherMafNorVe()
         Assert.True(ImportScanData(Files.Make("nofuel.csv", "RPM,MAF,MAP(kPa)", "1500,2500,40")))
         Assert.False(PublicVariables.MAFEnabled)
