@@ -88,7 +88,7 @@ Module Bin_Mod
     End Function
 
     ''' <param name="Binary_Path">This is the file we are going to parse for table data. It is expected to have already been loaded into the BinaryFiles structure</param>
-    ''' <returns>Returns false if there was an error loading this data</returns>
+    ''' <returns>Returns false if none of the tables could be loaded from this data</returns>
     ''' <remarks>This method will automatically try to determine which PCM is in the file, and then load the needed PCM info. This should be used for generic importing of the file.</remarks>
     Public Function Auto_Fill_Tables(ByVal Binary_Path As String) As Boolean
 
@@ -105,6 +105,8 @@ Module Bin_Mod
             MessageBox.Show("The tables for this PCM have not been added to this program." & vbNewLine & vbNewLine & _
             "Please import the tables using the csv files exported from PowrTuner.", "PCM not in file", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
+
+        Return MAFLoaded Or VELoaded Or TimingTableImported
 
     End Function
 
@@ -293,12 +295,12 @@ Module Bin_Mod
                     Next Counter
                     '-- Conversion takes place here
 
-                    If Convert.ToInt32(hexValue, 16) < 32767 Then
-                        ' Raw words from 32767 up are treated as negative by subtracting 65534, so
-                        ' 65530 becomes -4 before scaling. AdjustBinaryValue applies the reverse.
+                    If Convert.ToInt32(hexValue, 16) < 32768 Then
+                        ' Raw words from 32768 up are two's complement negatives, so 65532 becomes
+                        ' -4 before scaling. AdjustBinaryValue applies the reverse.
                         Row_Results = Convert.ToInt32(hexValue, 16) * Multiplier
                     Else
-                        Row_Results = (Convert.ToInt32(hexValue, 16) - 65534) * Multiplier
+                        Row_Results = (Convert.ToInt32(hexValue, 16) - 65536) * Multiplier
                     End If
 
                     'row = x, column = Column, layer = 3
@@ -335,9 +337,8 @@ Module Bin_Mod
 
     ''' <summary>
     ''' Reverses the GFS decoding using the current shared Multiplier. With Multiplier 0.5 and
-    ''' bValue -2, the result is -4 + 65534 = 65530, returned as "FFFA". The offset is added
-    ''' whenever PossibleNegative is set, even for positive values. Hex rounds the Single to a whole
-    ''' number.
+    ''' bValue -2, the result is -4 + 65536 = 65532, returned as "FFFC". Only negative values get
+    ''' the offset. Hex rounds the Single to a whole number.
     ''' </summary>
     Public Function AdjustBinaryValue(ByVal bValue As Single, Optional ByVal PossibleNegative As Boolean = False) As String
 
@@ -349,9 +350,10 @@ Module Bin_Mod
         Dim Negative As Boolean = False
 
         Data = bValue
-        If Data < 0 Or PossibleNegative Then Negative = True
+        ' Hex rounds, so a value that rounds to 0 is not stored as a negative.
+        If Math.Round(Data / ParameterMulti) < 0 Then Negative = True
         Data = Data / ParameterMulti
-        If Negative Then Data += 65534
+        If Negative Then Data += 65536
         BinFieldData = Hex(Data)
         ' Pads to four hex digits; longer results are returned as they are.
         If BinFieldData.Length = 3 Then
@@ -369,8 +371,8 @@ Module Bin_Mod
     ''' <summary>
     ''' Sums the image as big-endian 16-bit words. It skips the four bytes at the segment start,
     ''' where Save_Binary_File writes the result, so the stored checksum never feeds into itself. It
-    ''' also skips the gap between LowEnd and HighStart and the four bytes at segend. Returns
-    ''' "00000" when the OSID has no segment addresses.
+    ''' also skips the gap between LowEnd and HighStart and the four bytes at segend. Returns ""
+    ''' when the OSID has no segment addresses, so Save_Binary_File writes no checksum.
     ''' </summary>
     Public Function GenerateChecksum() As String
 
@@ -380,7 +382,7 @@ Module Bin_Mod
         Dim PC As Integer
         Dim sum As Long
         Dim MyOSID As String = Current_OSID
-        Dim Cs As String = "00000"
+        Dim Cs As String = ""
         Dim hexcs As String
         Dim PCMYear As String
         Dim Internal1 As Boolean

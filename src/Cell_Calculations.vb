@@ -77,7 +77,7 @@ Done:
         Dim iCounter As Integer
 
         ' Rounds to the nearest 400 cell, so 1850 gives 2000 with index 5. Anything at 6400 or
-        ' above returns 6400 with index 0.
+        ' above returns 6400 with index 16.
         If CurrentRPM < 6400 Then
             For Counter = 0 To 6400 Step 400
                 If (CurrentRPM - Counter >= -200) And (CurrentRPM - Counter <= 200) Then
@@ -89,6 +89,7 @@ Done:
 
         Else
             RPM_Cell = 6400
+            iCounter = 16
         End If
 
         If ReturnIndex Then Return iCounter
@@ -100,21 +101,21 @@ Done:
         Dim Counter As Single
         Dim kPa_Value As Single
 
-        ' Rounds to the nearest 10 kPa cell, so 57 gives 60. Below 20 gives 20 and above 140 gives
-        ' 140.
+        ' Rounds to the nearest 10 kPa cell, so 57 gives 60 and 25 gives 20, as the VE exports
+        ' do. 20 and below give 20, and 140 and above give 140.
         If CurrentkPa > 20 And CurrentkPa < 140 Then
 
             For Counter = 20 To 140 Step 10
 
-                If (CurrentkPa - Counter >= -4.99) And (CurrentkPa - Counter <= 4.99) Then
+                If (CurrentkPa - Counter >= -5) And (CurrentkPa - Counter <= 5) Then
                     kPa_Value = Counter
 
                     Exit For
                 End If
             Next
         Else
-            If CurrentkPa < 20 Then kPa_Value = 20
-            If CurrentkPa > 140 Then kPa_Value = 140
+            If CurrentkPa <= 20 Then kPa_Value = 20
+            If CurrentkPa >= 140 Then kPa_Value = 140
         End If
 
         Return kPa_Value
@@ -158,7 +159,7 @@ Done:
 
     ''' <summary>
     ''' Location is the hertz offset from MAF axis row icounter. Below 1 the value steps down from
-    ''' row icounter toward the row before it, so icounter must then be at least 1.
+    ''' row icounter toward the row before it; row 0 has none, so a reading below it gives row 0.
     ''' </summary>
     Public Function GetActualGramsPerSecond(ByVal icounter As Integer, ByVal Location As Single) As Single
 
@@ -169,7 +170,7 @@ Done:
         Dim Result As Single
         Dim MultiBy As Single
 
-        If Location < 1 Then
+        If Location < 1 And icounter > 0 Then
             LowCellValue = CSng(MAFTable(1, icounter - 1))
             HighCellValue = CSng(MAFTable(1, icounter))
             MultiBy = -1
@@ -179,12 +180,12 @@ Done:
             MultiBy = 1
         End If
 
-        ' Both ends of the loop count, so it passes Location + 1 times. Cells 20 and 45 give a
-        ' step of 0.2, and Location 10 then gives 20 + 11 × 0.2 = 22.2.
+        ' The loop passes once per whole hertz of Location, none for 0. Cells 20 and 45 give a
+        ' step of 0.2, and Location 10 then gives 20 + 10 × 0.2 = 22.
         DivideBy = (HighCellValue - LowCellValue) / 125
         Result = If(MultiBy > 0, LowCellValue, HighCellValue)
 
-        For Counter = 0 To Location Step MultiBy
+        For Counter = MultiBy To Location Step MultiBy
             If MultiBy > 0 Then
                 Result += DivideBy
             Else

@@ -120,6 +120,7 @@ Partial Public Class Form1
 
         ds.Tables.Add(0)
         Dim column As Integer
+        OKtoGraph = False
         Try
 
             For column = 0 To GridColumnCount
@@ -141,12 +142,9 @@ Partial Public Class Form1
                     End If
                 Else
                     strDefaultColName = GridData(column, 0)
-                    ' OKtoGraph is set again for every named column, so after the loop it reflects
-                    ' only the last named header.
+                    ' Any "Grams Per Second" header makes the file graphable.
                     If strDefaultColName = "Grams Per Second" Then
                         OKtoGraph = True
-                    Else
-                        OKtoGraph = False
                     End If
                 End If
                 dt.Columns(column).ColumnName = strDefaultColName
@@ -266,8 +264,8 @@ Partial Public Class Form1
         ' This drops the trailing comma and needs at least one header column.
         strTemp = strTemp.Substring(0, strTemp.Length - 1)
         writer.WriteLine(strTemp)
-        ' Grid rows 0 to GridRowCount - 2 match the GridRowCount - 1 data rows below the header.
-        For y = 0 To PublicVariables.GridRowCount - 2
+        ' Every row the grid shows is written, so rows the user added or deleted count too.
+        For y = 0 To CType(DataGrid2.DataSource, DataTable).DefaultView.Count - 1
             strTemp = ""
             ' Only columns up to GridColumnCount are written, so a Total FT column added in
             ' FillTheGrid is left out of the file.
@@ -313,6 +311,8 @@ Partial Public Class Form1
         Dim CurrentColumn As Integer = 0
         Dim column As Integer
         Dim strColName As String
+        ' The scan's own last column; GridColumnCount belongs to the Edit Grid.
+        Dim LastColumn As Integer = PublicVariables.ScanDataColumnCount
 
         Dim ds As New DataSet
         Dim dr As DataRow
@@ -324,9 +324,9 @@ Partial Public Class Form1
 
         Try
 
-            For column = 0 To PublicVariables.GridColumnCount
-                ' Columns with no header are skipped, and GridColumnCount is lowered for each one
-                ' at NextLoop.
+            For column = 0 To LastColumn
+                ' Columns with no header are skipped, and LastColumn is lowered for each one at
+                ' NextLoop.
                 If ScanData(column, 0) = Nothing Then GoTo NextLoop
 
                 dt.Columns.Add("col" & column.ToString)
@@ -351,10 +351,10 @@ Partial Public Class Form1
 
                 grdDefaultCols(column) = PublicVariables.ScanData(column, 0).ToString
 NextLoop:
-                ' The For bound was evaluated once, so lowering GridColumnCount does not shorten
-                ' this loop. It only shortens the row loop below.
+                ' The For bound was evaluated once, so lowering LastColumn does not shorten this
+                ' loop. It only shortens the row loop below.
                 If PublicVariables.ScanData(column, 0) = Nothing Then
-                    PublicVariables.GridColumnCount = PublicVariables.GridColumnCount - 1
+                    LastColumn = LastColumn - 1
                 End If
             Next
         Catch exINITCols As Exception
@@ -367,7 +367,7 @@ NextLoop:
         Try
             For CurrentRow = 1 To PublicVariables.GridRowCount - 1
                 dr = dt.NewRow
-                For CurrentColumn = 0 To PublicVariables.GridColumnCount
+                For CurrentColumn = 0 To LastColumn
 
                     Application.DoEvents()
                     If dt.Columns(CurrentColumn).DataType Is System.Type.GetType("System.Single") Then
@@ -668,12 +668,11 @@ NextLoop:
                 CSVPath = useFileName
                 csvLoaded = True
                 TabControl1.SelectedIndex = 1
+                ' Only a file that just loaded is graphed.
+                If OKtoGraph Then ShowGraph()
             End If
             Label1.Visible = False
         End If
-        ' This check is outside the filename test, so it uses whatever OKtoGraph the last grid
-        ' load left behind.
-        If OKtoGraph Then ShowGraph()
 
 
     End Sub

@@ -84,8 +84,8 @@ Partial Public Class Form1
         Dim newDlg As New OpenFileDialog
         newDlg.Title = "Import Good Fuel Spark Table"
         newDlg.Filter = "*.csv|*.csv"
-        ' This importer keeps its last path in its own INI key, storing the full file name rather
-        ' than a folder. The MAF folder is the fallback when the key is absent.
+        ' This importer keeps its last folder in its own INI key. The MAF folder is the fallback
+        ' when the key is absent.
         newDlg.InitialDirectory = ReadINI.sGetINI(s_File_Path, "Main", "Last_GFS_Path", LastMafLocation)
         If newDlg.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
         If newDlg.FileName = "" Then Exit Sub
@@ -93,7 +93,7 @@ Partial Public Class Form1
         fi = New FileInfo(newDlg.FileName)
         gTimingTablePath = newDlg.FileName
 
-        ReadINI.writeINI(s_File_Path, "Main", "Last_GFS_Path", gTimingTablePath)
+        ReadINI.writeINI(s_File_Path, "Main", "Last_GFS_Path", fi.DirectoryName)
 
         TimingTableImported = ImportTimingTable(newDlg.FileName, 3, True)
 

@@ -289,7 +289,7 @@ Partial Public Class Form1
             DataGrid8.PreferredColumnWidth = 75
             DataGrid8.DataSource = ds.Tables(0)
             DataGrid8.ReadOnly = True
-            Grid8TopMargin = DataGrid5.GetCellBounds(0, 0).Top
+            Grid8TopMargin = DataGrid8.GetCellBounds(0, 0).Top
             ' The caption and tab text come from ScanData(PID_Index, 0), so PID_Index must be a
             ' valid first index of ScanData.
             DataGrid8.CaptionText = strPIDFormat & " " & ScanData(PID_Index, 0) & " Per Timing Table Cell - using " & strScanFilter & " from scan data"
@@ -370,7 +370,7 @@ Partial Public Class Form1
             DataGrid9.PreferredColumnWidth = 75
             DataGrid9.DataSource = ds.Tables(0)
             DataGrid9.ReadOnly = True
-            Grid9TopMargin = DataGrid5.GetCellBounds(0, 0).Top
+            Grid9TopMargin = DataGrid9.GetCellBounds(0, 0).Top
             DataGrid9.CaptionText = strPIDFormat & " " & ScanData(PID_Index, 0) & " Per Timing Table Cell - using " & strScanFilter & " from scan data"
             TabPage11.Text = PublicVariables.ScanData(PID_Index, 0)
             DataGrid9.Refresh()
@@ -728,19 +728,20 @@ Partial Public Class Form1
                 ' Grid values are divided by the table scale to get the stored raw number. For
                 ' example, 12.5 with a scale of 0.5 gives 25.
                 dec_value = dec_value / table_scale
-                If b_useOSversion = True And dec_value < 0 Then
-                    ' For OS-based tables a negative raw value is offset by 65534, so -1 becomes
-                    ' 65533, hex FFFD. Other tables clamp negatives to 0.
-                    dec_value = dec_value + 65534
+                If b_useOSversion = True And Math.Round(dec_value) < 0 Then
+                    ' For OS-based tables a negative raw value is stored as its two's complement,
+                    ' so -1 becomes 65535, hex FFFF. Other tables clamp negatives to 0.
+                    dec_value = dec_value + 65536
                 Else
                     If dec_value < 0 Then dec_value = 0
                 End If
+                ' A word holds at most 65535, so larger values are clamped to it.
+                If dec_value > 65535 Then dec_value = 65535
 
                 strByte = Hex(dec_value)
 
                 ' Pads to four hex digits so the two Substring calls below always find two bytes,
-                ' and 0 gives "0000". A value above 65535 gives five or more digits, and only the
-                ' first four are written.
+                ' and 0 gives "0000".
                 If strByte.Length = 3 Then
                     strByte = "0" & strByte
                 Else

@@ -158,7 +158,7 @@ Partial Public Class Form1
 
                     'Check if the high bit is set, if so grab remainder and add to max value
                     If Convert.ToInt32(instruction2, 16) > 32767 And HighByte Then
-                        ColumnValue = CStr((Convert.ToInt32(instruction2, 16) - 65534) * Multiplier)
+                        ColumnValue = CStr((Convert.ToInt32(instruction2, 16) - 65536) * Multiplier)
                     Else
                         ColumnValue = CStr(Convert.ToInt32(instruction2, 16) * Multiplier)
                     End If

@@ -139,15 +139,14 @@ Partial Public Class Form1
             ofdImportBinary.Filter = "Binary Files (*.bin)|*.bin"
             ofdImportBinary.InitialDirectory = PublicVariables.LastBinLocation
             ofdImportBinary.ShowDialog()
-            ' These flags are cleared before the cancel check. A cancelled dialog therefore still
-            ' greys out and disables the VE controls below.
-            PublicVariables.VELoaded = False
-            PublicVariables.MAFLoaded = False
-            PublicVariables.TimingTableImported = False
 
             If ofdImportBinary.FileName = "" Then
                 'User Hit Cancel
             Else
+                ' Cleared only once a file is chosen, so a cancelled dialog keeps what was loaded.
+                PublicVariables.VELoaded = False
+                PublicVariables.MAFLoaded = False
+                PublicVariables.TimingTableImported = False
                 If Bin_Mod.ImportBinaryFile(ofdImportBinary.FileName) = True Then
                     PublicVariables.BinaryFilePath = ofdImportBinary.FileName
 

@@ -231,7 +231,7 @@ Friend Module Module1
 
                 MyStream.Close()
             Catch ex As Exception
-                MyStream.Close()
+                If MyStream IsNot Nothing Then MyStream.Close()
             Finally
                 ' Runs after both success and failure, so every location read later has a usable
                 ' value.
@@ -424,6 +424,7 @@ Friend Module Module1
                     If PublicVariables.ColumnNames(i) <> fl(i) Then
                         MessageBox.Show("The scan you are trying to import does not" & vbCrLf & "match the scan file you already imported." & vbCrLf & vbCrLf & "Can not add this scan file.  Import the file" & vbCrLf & "after clearing the existing data." _
                             , "Import Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        sr.Close()
                         Exit Function
                     End If
                 End If
@@ -949,8 +950,9 @@ Friend Module Module1
 
         Dim NewPath As String = FileToCreate
         PublicVariables.NewDataPath = NewPath
+        Dim fs As StreamWriter = Nothing
         Try
-            Dim fs As StreamWriter = New StreamWriter(FileToCreate)
+            fs = New StreamWriter(FileToCreate)
             Dim iatPID As Integer = 1000
             Dim LTFT As Integer = 1000
             Dim STFT As Integer = 1000
@@ -1045,10 +1047,15 @@ Friend Module Module1
             'Loop through the scan data and calculate all cell values 
             For j = 1 To PublicVariables.ScanDataRowCount - 1
                 If timePID < 1000 AndAlso Not PublicVariables.ScanData(timePID, j) = Nothing Then
-                    ' Seconds are the two characters before the last ':' plus the three after it,
-                    ' so "12:34:56:789" gives 56.789. Only the seconds field is used.
-                    Pltim = PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") - 2, 2)
-                    Pltim = Convert.ToSingle(Pltim.ToString & "." & PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") + 1, 3).ToString)
+                    If PublicVariables.ScanData(timePID, j).LastIndexOf(":") < 0 Then
+                        ' A Milliseconds column holds a plain count, so 56789 gives 56.789.
+                        Pltim = Val(PublicVariables.ScanData(timePID, j)) / 1000
+                    Else
+                        ' Seconds are the two characters before the last ':' plus the three after
+                        ' it, so "12:34:56:789" gives 56.789. Only the seconds field is used.
+                        Pltim = PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") - 2, 2)
+                        Pltim = Convert.ToSingle(Pltim.ToString & "." & PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") + 1, 3).ToString)
+                    End If
                 End If
 
                 naxis = 0
@@ -1159,6 +1166,7 @@ Friend Module Module1
             End If
             fs.Close()
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             MessageBox.Show("Could not export the mg/cyl changes." & vbCrLf & vbCrLf & _
                 ex.Message, "Error Exporting", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -1184,6 +1192,7 @@ Friend Module Module1
         Dim s As String = sr.ReadLine()
         If s Is Nothing Then
             MsgBox("The file you are trying to open is not a valid .csv file" & vbCrLf & PathToTable)
+            sr.Close()
             Return False
         End If
 
@@ -1452,7 +1461,7 @@ Friend Module Module1
                 If PublicVariables.ScanData(mgcy, a) > 97 And PublicVariables.ScanData(mgcy, a) < 102 And PublicVariables.ScanData(RPM, a) > 600 And eAF Then
                     ' Only rows where TP has not dropped since the previous row add to the
                     ' averages. High and low TP below take every qualifying row.
-                    If PublicVariables.ScanData(TPS, a - 1) <= PublicVariables.ScanData(TPS, a) Then
+                    If Val(PublicVariables.ScanData(TPS, a - 1)) <= Val(PublicVariables.ScanData(TPS, a)) Then
                         b15 = Cell_Calculations.GetRPMCell(PublicVariables.ScanData(RPM, a), True)
                         PEArray(0, b15) = PEArray(0, b15) + CDbl(PublicVariables.ScanData(TPS, a))
                         PEArray(1, b15) = PEArray(1, b15) + CDbl(PublicVariables.ScanData(RPM, a))
@@ -1972,6 +1981,7 @@ skiphit:
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             PublicVariables.BinaryFileChanged = True
         End If
+        blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & _
             vbCrLf & vbCrLf & "An explanation of the changes has been saved as" & _
             vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
@@ -2084,7 +2094,7 @@ skiphit:
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
                 If mapValue > 97 And mapValue < 102 And rpmValue > 600 And eAF Then
-                    If PublicVariables.ScanData(tpCol, n - 1) <= PublicVariables.ScanData(tpCol, n) Then
+                    If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
                         rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
                         PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, n))
@@ -2463,6 +2473,7 @@ skiphit:
             SaveVEVariance(debugfilepath, True)
         End If
 
+        blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & vbCrLf & _
                 vbCrLf & "An explanation of the changes has been saved as" & _
                 vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
@@ -2571,7 +2582,7 @@ skiphit:
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
                 If mapValue > 97 And mapValue < 102 And rpmValue > 600 And eAF Then
-                    If PublicVariables.ScanData(tpCol, n - 1) <= PublicVariables.ScanData(tpCol, n) Then
+                    If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
                         rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
                         PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, n))
@@ -2930,6 +2941,7 @@ skiphit:
             SaveVEVariance(debugfilepath, True)
         End If
 
+        blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & vbCrLf & _
                 vbCrLf & "An explanation of the changes has been saved as" & _
                 vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
@@ -3065,7 +3077,7 @@ skiphit:
             Exit Function
         End Try
 
-        For jh = 1 To PublicVariables.ScanDataRowCount
+        For jh = 1 To PublicVariables.ScanDataRowCount - 1
             vEreturn = Val(PublicVariables.ScanData(LoadPID, jh))
             RPMs = Val(PublicVariables.ScanData(rpmPID, jh))
             OLvrN = 0
@@ -3085,21 +3097,20 @@ skiphit:
             End If
 
             If vEreturn > 20 And vEreturn < 140 Then
-                ' Matches a 10 kPa row within 4.99, slightly narrower than the 5 used by the VE
-                ' exports.
+                ' Matches a 10 kPa row within 5, as the VE exports do.
                 For slct = 20 To 140 Step 10
-                    If vEreturn - slct >= -4.99 And vEreturn - slct <= 4.99 Then
+                    If vEreturn - slct >= -5 And vEreturn - slct <= 5 Then
                         selct = slct
                         Exit For
                     End If
                     OLvrN = OLvrN + 1
                 Next
             Else
-                If vEreturn < 20 Then
+                If vEreturn <= 20 Then
                     selct = 20
                     OLvrN = 0
                 End If
-                If vEreturn > 140 Then
+                If vEreturn >= 140 Then
                     selct = 140
                     OLvrN = 12
                 End If

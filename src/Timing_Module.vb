@@ -407,9 +407,9 @@ Add_KR_Data:
             ' low-MAF cutoff here.
             If mprpm = 0 Or MPMAF = 0 Then Continue For
             ' ScanDataToUse 2 keeps only rows with KR and 3 keeps only rows without KR. Any other
-            ' value uses every row.
-            If ScanDataToUse = 2 And Val(ScanData(KRColumn, RowNumber)) = 0 Then Continue For
-            If ScanDataToUse = 3 And Val(ScanData(KRColumn, RowNumber)) > 0 Then Continue For
+            ' value uses every row. A scan without a KR column (1000) has no rows with KR.
+            If ScanDataToUse = 2 And (KRColumn > 100 OrElse Val(ScanData(KRColumn, RowNumber)) = 0) Then Continue For
+            If ScanDataToUse = 3 And KRColumn < 100 AndAlso Val(ScanData(KRColumn, RowNumber)) > 0 Then Continue For
             CellCount = GetSparkMgCylCell(mprpm, MPMAF, 4)
             RECount = Get_VE_RPM_Cell(mprpm, True)
 

@@ -222,16 +222,15 @@ Public Class frmCompareTables
                 ' Degrees difference is table 2 minus table 1, so a positive value means table 2
                 ' has more advance. Example: 12.5 - 10 = 2.5.
                 Difference = Compare_Spark_Data(intRow, intCol, 1) - Compare_Spark_Data(intRow, intCol, 0)
-                ' FormatNumber rounds to 4 decimals and Val turns it back into a number.
-                ' Parentheses for negatives are turned off so Val reads "-2.5" as a negative
-                ' rather than failing on "(2.5)".
-                Difference = Val(FormatNumber(Difference, 4, True, False))
+                ' Rounded to 4 decimals as text that Val reads back. The text is written with a
+                ' decimal point whatever the regional settings, since Val stops at a comma.
+                Difference = Val(Difference.ToString("0.####", Globalization.CultureInfo.InvariantCulture))
                 Compare_Spark_Data(intRow, intCol, 2) = Difference
                 PercentDifference = Compare_Spark_Data(intRow, intCol, 2) / Compare_Spark_Data(intRow, intCol, 0)
-                PercentDifference = Val(FormatNumber(PercentDifference, 4, True, False))
+                PercentDifference = Val(PercentDifference.ToString("0.####", Globalization.CultureInfo.InvariantCulture))
                 ' Fraction times 100 gives percent: 2.5 / 10 = 0.25, shown as 25. A zero in table
                 ' 1 makes the Single division give infinity or NaN rather than raise an error.
-                Compare_Spark_Data(intRow, intCol, 3) = (Val(Format((PercentDifference * 100), "###.#####")))
+                Compare_Spark_Data(intRow, intCol, 3) = (Val((PercentDifference * 100).ToString("###.#####", Globalization.CultureInfo.InvariantCulture)))
 
             Next
         Next

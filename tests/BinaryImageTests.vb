@@ -3,8 +3,9 @@ Public Class BinaryImageTests
 
     ''' <summary>
     ''' A 512 KB image with its OSID five bytes from the end, a MAF table (cell i is i + 1 g/s), a
-    ''' VE table (every cell 1.0), a GFS table (every cell 22.5) and one additional table of
-    ''' 2 rows by 3 cells at the addresses of the test's data file.
+    ''' VE table (every cell 1.0), a GFS table (every cell 22.5 but the first, one step below 0)
+    ''' and one additional table of 2 rows by 3 cells, its fifth cell -1, at the addresses of the
+    ''' test's data file.
     ''' </summary>
     Public Shared Function MakeImage() As String
         Dim b(512 * 1024 - 1) As Byte
@@ -18,9 +19,11 @@ Public Class BinaryImageTests
         For i As Integer = 0 To 16 * 21
             Word(b, &H20000 + 2 * i, 1024)
         Next
+        Word(b, &H20000, &HFFFF)
         For i As Integer = 0 To 5
             Word(b, &H23000 + 2 * i, 10 * (i + 1))
         Next
+        Word(b, &H23008, &HFFFE)
         b(2) = 7 : b(&H9000) = 1 : b(&H50001) = 3
         Dim p As String = Files.Target("image.bin")
         Directory.CreateDirectory(Files.Dir)
@@ -30,7 +33,7 @@ Public Class BinaryImageTests
             "ret_GFSLoc=20000", "ret_MAFLoc=21000", "ret_VELoc=22000", "ret_VERowCount=13",
             "[" & OSID & ".1]", "Table_Name=Idle Airflow", "Start_Position=23000", "Element_Size=2",
             "Factor=0.5", "Column_Count=2", "Row_Count=3", "Row_Header_Step=400",
-            "Row_Header_Start=800", "Table_Description=Idle air per RPM")
+            "Row_Header_Start=800", "AllowNegative=True", "Table_Description=Idle air per RPM")
         Return p
     End Function
 
@@ -63,6 +66,7 @@ Public Class BinaryImageTests
             Assert.True(PublicVariables.TimingTableImported)
             Assert.Equal(22.5, Spark_Data(15, 20, 3), 3)
             Assert.Equal(22.5, Spark_Data(15, 20, 4), 3)
+            Assert.Equal(-0.022, Spark_Data(0, 0, 3), 3)
 
             ' The Additional Stuff tab lists the table; Save Table writes the grid back.
             main.TabControl1.SelectedTab = main.TabPage12
@@ -70,10 +74,21 @@ Public Class BinaryImageTests
             main.ListBox1.SelectedIndex = 0
             Assert.Equal(5.0!, CSng(main.DataGrid10.Item(0, 0)))
             Assert.Equal(30.0!, CSng(main.DataGrid10.Item(1, 2)))
+            Assert.Equal(-1.0!, CSng(main.DataGrid10.Item(1, 1)))
             CType(main.DataGrid10.DataSource, DataTable).Rows(1)(2) = 40.0!
             main.Button18.PerformClick()
             Assert.Equal(80, CInt(PublicVariables.BinaryFile(&H23000 + 11)))
+            Assert.Equal({&HFF, &HFE}, {PublicVariables.BinaryFile(&H23008), PublicVariables.BinaryFile(&H23009)}.Select(Function(x) CInt(x)))
             Assert.True(PublicVariables.BinaryFileChanged)
+
+            ' Opening another image and cancelling keeps the tables loaded.
+            Using d3 As New Dialogs("")
+                main.MenuItem52.PerformClick()
+            End Using
+            Assert.True(PublicVariables.MAFLoaded And PublicVariables.VELoaded And PublicVariables.TimingTableImported)
+            Using d4 As New Dialogs("No")
+                Assert.True(Auto_Fill_Tables(image))
+            End Using
             main.Hide()
         End Using
     End Sub
@@ -87,7 +102,7 @@ Public Class BinaryImageTests
         Assert.Equal("", TableInformation.Table_Information(1, 1))
         PublicVariables.Current_OSID = "999"
         Using d As New Dialogs()
-            Auto_Fill_Tables("image.bin")
+            Assert.False(Auto_Fill_Tables("image.bin"))
             Assert.Contains("PCM not in file", d.Seen)
         End Using
         Assert.False(PublicVariables.MAFLoaded)
@@ -126,5 +141,14 @@ Public Class BinaryImageTests
         Dim expected As String = Hex(sum).PadLeft(8, "0"c)
         Assert.Equal(expected, String.Concat(written.Skip(&H10000).Take(4).Select(Function(x) x.ToString("X2"))))
         Assert.Equal(7, written(2))
+
+        ' Without a checksum segment for the OSID the image is saved as it is.
+        ImportBinaryFile(image)
+        PublicVariables.Current_OSID = "999"
+        Dim asIs As String = Files.Target("saved-as-is.bin")
+        Using d As New Dialogs(Dialogs.Pick(asIs), "OK", "OK")
+            Save_Binary_File()
+        End Using
+        Assert.Equal(File.ReadAllBytes(image), File.ReadAllBytes(asIs))
     End Sub
 End Class

@@ -52,6 +52,20 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub BoostRowsAbove6400RpmAreReportedInThe6400Cell()
+        Using main As Form1 = OpenMain()
+            Dim rows() As String = Enumerable.Repeat("6500,9000,2,100,80", 4).ToArray()
+            Load(main, Files.Make("boost.csv", {"RPM,MAF,LTFT,MAP(kPa),TP %"}.Concat(rows).ToArray()), ScanAndSettingsTests.MafTable("maf.csv"))
+            Dim exported As String = Files.Target("boost-maf.csv")
+            Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(exported), "No")
+                main.Button7.PerformClick()
+            End Using
+            Assert.Contains("RPM Cell: 6400   Average TPS: 80", File.ReadAllText(Path.ChangeExtension(exported, "txt")))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub VeCellsWithoutHitsKeepTheirValueAtHitCountZero()
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ve:=VeTable("ve.csv"))

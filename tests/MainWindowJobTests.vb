@@ -104,6 +104,9 @@ Public Class MainWindowJobTests
 
     <Fact>
     Public Sub CompareTimingTablesShowsTheDifferenceAndPercentage()
+        ' Regional settings with a decimal comma give the same numbers.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Using main As Form1 = OpenMain()
             main.MenuItem25.PerformClick()
             Dim compare As frmCompareTables = Application.OpenForms.OfType(Of frmCompareTables).Last()
@@ -116,6 +119,7 @@ Public Class MainWindowJobTests
             compare.Close()
             main.Hide()
         End Using
+        Threading.Thread.CurrentThread.CurrentCulture = culture
     End Sub
 
     <Fact>
@@ -157,6 +161,22 @@ Public Class MainWindowJobTests
             Using d As New Dialogs("OK", Dialogs.Pick(ScanAndSettingsTests.PowrTunerScan("third-scan.csv")), "Yes")
                 main.Button2.PerformClick()
             End Using
+            Assert.Equal(4, PublicVariables.ScanDataRowCount)
+
+            ' Ten scans are the limit: No keeps them, Yes clears them for the new one.
+            For n As Integer = 1 To 9
+                Using d As New Dialogs("OK", Dialogs.Pick(ScanAndSettingsTests.PowrTunerScan("more-scan.csv")), "No")
+                    main.Button2.PerformClick()
+                End Using
+            Next
+            Assert.Equal(31, PublicVariables.ScanDataRowCount)
+            For Each answer As String In {"No", "Yes"}
+                Using d As New Dialogs("OK", Dialogs.Pick(ScanAndSettingsTests.PowrTunerScan("limit-scan.csv")), answer)
+                    main.Button2.PerformClick()
+                    Assert.Equal("Import Limit", d.Seen.Last())
+                End Using
+                Assert.True(main.MenuItem1.Enabled)
+            Next
             Assert.Equal(4, PublicVariables.ScanDataRowCount)
             main.Hide()
         End Using
@@ -297,12 +317,59 @@ Public Class MainWindowJobTests
     <Fact>
     Public Sub MgCylOfAReadingJustBelowAMafRowLiesBetweenTheTwoRows()
         Using main As Form1 = OpenMain()
-            Load(main, Files.Make("below-row.csv", "RPM,MAF,LTFT,MAP(kPa)", "1500,2490,2,40"), ScanAndSettingsTests.MafTable("maf.csv"))
+            ' The first MAF row has none below it; a Milliseconds column holds no colons.
+            Load(main, Files.Make("below-row.csv", "Milliseconds,RPM,MAF,LTFT,MAP(kPa)", "56789,1500,2490,2,40", "56800,1500,1500,2,40"), ScanAndSettingsTests.MafTable("maf.csv"))
             Dim exported As String = Files.Target("below-row-mgcyl.csv")
             Using d As New Dialogs(Dialogs.Pick(exported), "OK")
                 main.Button3.PerformClick()
+                Assert.Equal({"Export Mg/Cyl with Scan Data", "Export Complete"}, d.Seen)
             End Using
-            Assert.Equal(132.16, Val(File.ReadAllLines(exported)(1).Split(","c)(4)), 2)
+            Assert.Equal(132.27, Val(File.ReadAllLines(exported)(1).Split(","c)(5)), 2)
+            Assert.Equal(26.67, Val(File.ReadAllLines(exported)(2).Split(","c)(5)), 2)
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowingTheScanKeepsTheColumnsOfTheEditGrid()
+        Using main As Form1 = OpenMain()
+            main.CheckBox1.Checked = False
+            Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ScanAndSettingsTests.MafTable("maf.csv"))
+            main.CheckBox1.Checked = True
+            Using d As New Dialogs(Dialogs.Pick(Files.Target("shown-mgcyl.csv")), "OK")
+                main.Button3.PerformClick()
+            End Using
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.CheckBox1, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+            Assert.Equal(8, CType(main.DataGrid1.DataSource, DataTable).Columns.Count)
+            Dim saved As String = Files.Target("shown-grid.csv")
+            main.TabControl1.SelectedIndex = 1
+            Using d As New Dialogs(Dialogs.Pick(saved))
+                main.Button10.PerformClick()
+            End Using
+            Assert.Equal(13, File.ReadAllLines(saved)(0).Split(","c).Length)
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditGridSavesTheRowsAddedAndDeleted()
+        Using main As Form1 = OpenMain()
+            PublicVariables.GraphCount = 0
+            main.EditFileInGrid(ScanAndSettingsTests.MafTable("edited.csv"))
+            Dim table As DataTable = CType(main.DataGrid2.DataSource, DataTable)
+            table.Rows.Add("Hertz 11625", 83)
+            Dim saved As String = Files.Target("edited-saved.csv")
+            Using d As New Dialogs(Dialogs.Pick(saved))
+                main.Button10.PerformClick()
+            End Using
+            Assert.Equal("Hertz 11625,83", File.ReadAllLines(saved).Last())
+            table.Rows(0).Delete()
+            table.Rows(0).Delete()
+            Using d As New Dialogs(Dialogs.Pick(Files.Target("edited-saved.csv")))
+                main.Button10.PerformClick()
+            End Using
+            Assert.Equal({",Grams Per Second", "Hertz 1750,4"}, File.ReadAllLines(saved).Take(2))
+            Assert.Equal(81, File.ReadAllLines(saved).Length)
             main.Hide()
         End Using
     End Sub
@@ -313,7 +380,7 @@ Public Class MainWindowJobTests
         PublicVariables.DiagProg = True
         Try
             Using main As Form1 = OpenMain()
-                Dim scan As String = Files.Make("iat-scan.csv", "RPM,MAF,LTFT,STFT,MAP(kPa),IAT", "1500,2500,2,1,40,30", "2000,3000,4,-1,50,30")
+                Dim scan As String = Files.Make("iat-scan.csv", "RPM,MAF,LTFT,STFT,MAP(kPa),IAT", "1500,2500,2,1,40,30", "2000,3000,4,-1,50,30", "1600,2500,2,1,25,30", "1600,2500,2,1,25,30")
                 Load(main, scan, ScanAndSettingsTests.MafTable("maf.csv"))
                 Dim newVe As String = Path.Combine(Application.StartupPath, "NewVE.csv")
                 File.Delete(newVe)
@@ -321,6 +388,8 @@ Public Class MainWindowJobTests
                     main.Button5.PerformClick()
                 End Using
                 Assert.Equal(14, File.ReadAllLines(newVe).Length)
+                ' Two rows at 25 kPa and 1600 RPM give the kPa 20 row its estimate there.
+                Assert.Equal(0.1379, Val(File.ReadAllLines(newVe)(1).Split(","c)(5)), 3)
 
                 Dim diag As String = Path.Combine(Application.StartupPath, "dadiag.csv")
                 File.Delete(diag)

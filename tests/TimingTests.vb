@@ -166,4 +166,26 @@ Public Class TimingTests
             main.Hide()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CustomGridOfAScanWithoutKrHasNoRowsWithKr()
+        Using main As Form1 = OpenMain()
+            Load(main, Files.Make("no-kr.csv", "RPM,MAF,LTFT,STFT,MAP(kPa),Spark,TP %", "2000,3000,0,0,50,26,20"))
+            Using d As New Dialogs(Dialogs.Pick(BinaryImageTests.MakeImage()))
+                main.MenuItem52.PerformClick()
+            End Using
+            main.TabControl1.SelectedIndex = 3
+            main.TabControl2.SelectedIndex = 4
+            main.ComboBox1.Text = "TP %"
+            Using d As New Dialogs(Customize("Sum", "rows without KR"))
+                main.Button16.PerformClick()
+            End Using
+            Assert.Equal(20.0!, Enumerable.Range(0, 17).Sum(Function(i) Enumerable.Range(0, 21).Sum(Function(j) Spark_Data(i, j, 5))))
+            Using d As New Dialogs(Customize("Sum", "rows with KR"))
+                main.Button16.PerformClick()
+            End Using
+            Assert.Equal(0.0!, Enumerable.Range(0, 17).Sum(Function(i) Enumerable.Range(0, 21).Sum(Function(j) Spark_Data(i, j, 5))))
+            main.Hide()
+        End Using
+    End Sub
 End Class
