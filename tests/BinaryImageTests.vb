@@ -67,6 +67,13 @@ Public Class BinaryImageTests
             Assert.Equal(22.5, Spark_Data(15, 20, 3), 3)
             Assert.Equal(22.5, Spark_Data(15, 20, 4), 3)
             Assert.Equal(-0.022, Spark_Data(0, 0, 3), 3)
+            ' Saving the New Table writes the negative cell back as the same word.
+            main.TabControl1.SelectedIndex = 3
+            main.TabControl2.SelectedTab = main.TabPage9
+            Using d As New Dialogs(Dialogs.Pick(Files.Target("image-gfs.csv")), "OK")
+                main.Button14.PerformClick()
+            End Using
+            Assert.Equal({&HFF, &HFF, &H4, &H0}, PublicVariables.BinaryFile.Skip(&H20000).Take(4).Select(Function(x) CInt(x)))
 
             ' The Additional Stuff tab lists the table; Save Table writes the grid back.
             main.TabControl1.SelectedTab = main.TabPage12
