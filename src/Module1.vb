@@ -368,7 +368,7 @@ Friend Module Module1
         Dim iCount As Integer
         Dim blnReturn As Boolean
         Dim Row_Start As Integer
-        Dim FTToggle As Integer = -1
+        Dim FTCol As Integer = -1
         Dim FT_Max As Integer
         Dim FT_Min As Integer = Integer.MaxValue
 
@@ -462,7 +462,7 @@ Friend Module Module1
 
                 If PublicVariables.ScanData(ictr, 0).ToUpper = "FT CELL" Then
                     PublicVariables.FuelCellFilterEnabled = True
-                    FTToggle = ictr
+                    FTCol = ictr
                 End If
 
                 If PublicVariables.ScanData(ictr, 0).ToUpper = "STFT" Then
@@ -509,7 +509,7 @@ Friend Module Module1
                     If fl(i) = "" Then Exit For
                     PublicVariables.ScanData(i, j) = fl(i)
 
-                    If i = FTToggle Then
+                    If i = FTCol Then
                         If Val(fl(i)) > FT_Max Then
                             FT_Max = Val(fl(i))
                         End If
@@ -526,8 +526,8 @@ Friend Module Module1
             PublicVariables.ScanDataRowCount = j
             PublicVariables.GridRowCount = j
             ' A log whose fuel trim cells go above 4 is shifted down by one.
-            If Val(FT_Max) > 4 Then
-                ModifyScanFuelCell(FT_Max, FT_Min, FTToggle, Row_Start)
+            If FT_Max > 4 Then
+                ModifyScanFuelCell(FT_Max, FT_Min, FTCol, Row_Start)
             End If
         Catch ex As Exception
             MsgBox("There was an error reading the scan data from:" & vbCrLf & PathToTable & _
@@ -554,10 +554,10 @@ Friend Module Module1
         Dim m As Integer = 0
         Dim fl() As String = New String(50) {}
         Dim sr As StreamReader
-        Dim MAFReadingLine As Integer = 0
-        Dim M2R As Boolean = False
+        Dim MapColumn As Integer = 0
+        Dim convertInHg As Boolean = False
         Dim iCount As Integer
-        Dim mtrace As Single
+        Dim inHgValue As Single
         PublicVariables.MAFEnabled = False
         PublicVariables.VEEnabled = False
         fl = New String(50) {}
@@ -582,10 +582,10 @@ Friend Module Module1
         For i = 0 To iCount
 
             If fl(i) = "LFT1" Then fl(i) = "LTFT"
-            ' MAFReadingLine holds the MAP column, whose unit is checked and converted below.
+            ' The MAP column's unit is checked and converted below.
             If fl(i) = "MAP" Then
                 fl(i) = "MAP(kPa)"
-                MAFReadingLine = i
+                MapColumn = i
             End If
             If fl(i) = "FTC" Then fl(i) = "FT Cell"
             ' Order matters here. A "MAF" header is renamed before "MAFF" becomes "MAF", so only
@@ -646,8 +646,8 @@ Friend Module Module1
         ' The line after the names holds the unit of each column.
         s = sr.ReadLine
         fl = s.Split(",")
-        If fl(MAFReadingLine) = "inHg" Then
-            M2R = True
+        If fl(MapColumn) = "inHg" Then
+            convertInHg = True
         End If
 
         ' m stays 0 when no MAFF column exists, so column 0's unit is tested.
@@ -670,13 +670,13 @@ Friend Module Module1
                     If fl(i) = "" Then Exit For
                     PublicVariables.ScanData(i, j) = fl(i)
                 Next
-                If M2R = True Then
-                    mtrace = Val(PublicVariables.ScanData(MAFReadingLine, j))
-                    If Not Val(mtrace) = 0 Then
+                If convertInHg = True Then
+                    inHgValue = Val(PublicVariables.ScanData(MapColumn, j))
+                    If Not inHgValue = 0 Then
                         ' Converts inHg to kPa, since 1 kPa is 0.2953 inHg: 29.53 inHg becomes
                         ' 100. "###" gives a whole number. Zero is skipped because "###" formats 0
                         ' as an empty string.
-                        PublicVariables.ScanData(MAFReadingLine, j) = Format(mtrace / 0.2953, "###")
+                        PublicVariables.ScanData(MapColumn, j) = Format(inHgValue / 0.2953, "###")
                     End If
                 End If
             Next
@@ -708,8 +708,7 @@ Friend Module Module1
         Dim mH2G As Single = 0
         Dim inHGPID As Integer = 0
         Dim KPAPID As Integer = 0
-        Dim MAFReadingLine As Integer = 0
-        Dim M2R As Boolean = False
+        Dim convertInHg As Boolean = False
         Dim fl() As String = New String(50) {}
         Dim sr As StreamReader
         Dim rLine As Integer = 1
@@ -718,7 +717,7 @@ Friend Module Module1
         fl = New String(50) {}
         PublicVariables.STFTOptionEnabled = False
         PublicVariables.FuelCellFilterEnabled = False
-        Dim mtrace As Single
+        Dim inHgValue As Single
 
         Try
             sr = New StreamReader(PathToTable)
@@ -817,7 +816,7 @@ Friend Module Module1
         ' not converted.
         If KPAPID = 1 And Not inHGPID = 0 Then
             fl(inHGPID) = "MAP(kPa)"
-            M2R = True
+            convertInHg = True
         End If
 
         For i = 0 To iC
@@ -869,10 +868,10 @@ Friend Module Module1
                     PublicVariables.ScanData(i, j) = fl(i)
                 Next
 
-                If M2R = True Then
-                    mtrace = Val(PublicVariables.ScanData(inHGPID, j))
-                    If Not Val(mtrace) = 0 Then
-                        PublicVariables.ScanData(inHGPID, j) = Format(mtrace / 0.2953, "###")
+                If convertInHg = True Then
+                    inHgValue = Val(PublicVariables.ScanData(inHGPID, j))
+                    If Not inHgValue = 0 Then
+                        PublicVariables.ScanData(inHGPID, j) = Format(inHgValue / 0.2953, "###")
                     End If
                 End If
             Next
@@ -948,8 +947,7 @@ Friend Module Module1
         Dim f1 As New FileInfo(PublicVariables.SaveFileName)
         Dim FileToCreate As String = PublicVariables.SaveFileName
 
-        Dim NewPath As String = FileToCreate
-        PublicVariables.NewDataPath = NewPath
+        PublicVariables.NewDataPath = FileToCreate
         Dim fs As StreamWriter = Nothing
         Try
             fs = New StreamWriter(FileToCreate)
@@ -967,28 +965,28 @@ Friend Module Module1
             Dim a As Integer
             Dim i As Integer
             Dim j As Integer
-            Dim naxis As Integer
+            Dim tableIndex As Integer
             Dim tempstr As String = Nothing
             Dim strVE As String
-            Dim fuleta As String
-            Dim I15 As Boolean = False
+            Dim totalFT As String
+            Dim peMode As Boolean = False
             Dim TPScalc As Boolean = False
-            Dim crnt As Single
-            Dim hpfta As Single
+            Dim mafValue As Single
+            Dim tableHertz As Single
             Dim rpmValue As Single
-            Dim GL As Single
+            Dim gramsPerSecond As Single
             Dim mgcylg As Single
             Dim mgcyl As Single
             Dim mgcells As Integer
             Dim rpmcells As Integer
-            Dim Pltim As Single
+            Dim scanSeconds As Single
             Dim TPSstart As Single
             Dim PETLmetime As Single
             Dim peTPS As Single
-            Dim APw As Single
+            Dim basePEAF As Single
             Dim PEvsTP As Single
             Dim PEvsTi As Single
-            Dim Pwf As Single
+            Dim estAF As Single
             Dim estVE As Single
 
             'Are all the required PID's present??
@@ -1007,12 +1005,12 @@ Friend Module Module1
                 If PublicVariables.ScanData(a, 0).ToUpper = "ECT" Then ect = a
                 If PublicVariables.ScanData(a, 0) = "Time(hh:mm:ss:mmm)" Or PublicVariables.ScanData(a, 0) = "Milliseconds" Then timePID = a
             Next
-            I15 = False
+            peMode = False
             ' PE mode needs A/F, ECT, TP % and time columns plus a loaded binary; 1000 marks a
             ' column that was not found.
             If AF < 1000 And ect < 1000 And TPSs < 1000 And timePID < 1000 Then
                 If PublicVariables.BinaryFileLoaded = True Then
-                    I15 = True
+                    peMode = True
                 End If
             End If
             tempstr = PublicVariables.ScanData(0, 0)
@@ -1024,7 +1022,7 @@ Friend Module Module1
             Next
             ' In PE mode the CSV gets PE columns in place of the mg/cyl ones. The grid keeps the
             ' mg/cyl columns and adds the PE estimate as a sixth column.
-            If I15 = True Then
+            If peMode = True Then
                 fs.WriteLine(tempstr & ",Base PE A/F,PEvsTPS,Sec,PEvsTime,Est A/F,nothing")
                 ' After the For loop, a is ScanDataColumnCount + 1, the first free column.
                 PublicVariables.GridData(a, 0) = "Actual Mg/Cyl"
@@ -1049,70 +1047,70 @@ Friend Module Module1
                 If timePID < 1000 AndAlso Not PublicVariables.ScanData(timePID, j) = Nothing Then
                     If PublicVariables.ScanData(timePID, j).LastIndexOf(":") < 0 Then
                         ' A Milliseconds column holds a plain count, so 56789 gives 56.789.
-                        Pltim = Val(PublicVariables.ScanData(timePID, j)) / 1000
+                        scanSeconds = Val(PublicVariables.ScanData(timePID, j)) / 1000
                     Else
                         ' Seconds are the two characters before the last ':' plus the three after
                         ' it, so "12:34:56:789" gives 56.789. Only the seconds field is used.
-                        Pltim = PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") - 2, 2)
-                        Pltim = Convert.ToSingle(Pltim.ToString & "." & PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") + 1, 3).ToString)
+                        scanSeconds = PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") - 2, 2)
+                        scanSeconds = Convert.ToSingle(scanSeconds.ToString & "." & PublicVariables.ScanData(timePID, j).Substring(PublicVariables.ScanData(timePID, j).LastIndexOf(":") + 1, 3).ToString)
                     End If
                 End If
 
-                naxis = 0
+                tableIndex = 0
                 'find base mg/cyl for this maf
                 Do
-                    crnt = Val(PublicVariables.ScanData(kghPID, j))
-                    hpfta = Val(PublicVariables.MAFTable(0, naxis))
+                    mafValue = Val(PublicVariables.ScanData(kghPID, j))
+                    tableHertz = Val(PublicVariables.MAFTable(0, tableIndex))
                     rpmValue = Val(PublicVariables.ScanData(rpmPID, j))
-                    ' Only the first MAF row within 62.5 is used. If none matches, GL and mgcyl
-                    ' keep the previous scan row's values.
-                    If crnt - hpfta >= -62.5 And crnt - hpfta <= 62.5 Then
-                        GL = Cell_Calculations.GetActualGramsPerSecond((naxis), crnt - hpfta)
+                    ' Only the first MAF row within 62.5 is used. If none matches, gramsPerSecond
+                    ' and mgcyl keep the previous scan row's values.
+                    If mafValue - tableHertz >= -62.5 And mafValue - tableHertz <= 62.5 Then
+                        gramsPerSecond = Cell_Calculations.GetActualGramsPerSecond(tableIndex, mafValue - tableHertz)
                         ' The x1000 here and the /1000 before EstimatedVE cancel out, so
-                        ' EstimatedVE receives GL at its original scale.
-                        GL = GL * 1000
+                        ' EstimatedVE receives gramsPerSecond at its original scale.
+                        gramsPerSecond = gramsPerSecond * 1000
 
-                        ' At 3000 rpm the divisor is 3000/60/2 x 6 = 150. GL 30 becomes 30000, and
-                        ' 30000 / 150 gives an mgcyl of 200.
+                        ' At 3000 rpm the divisor is 3000/60/2 x 6 = 150. gramsPerSecond 30 becomes
+                        ' 30000, and 30000 / 150 gives an mgcyl of 200.
                         mgcylg = ((rpmValue / 60) / 2 * 6)
-                        mgcyl = (GL) / mgcylg
+                        mgcyl = gramsPerSecond / mgcylg
                         Exit Do
                     End If
-                    naxis = naxis + 1
-                Loop Until naxis > 80
+                    tableIndex = tableIndex + 1
+                Loop Until tableIndex > 80
 
                 rpmcells = Cell_Calculations.Get_VE_RPM_Cell(PublicVariables.ScanData(rpmPID, j), False)
                 ' Takes the MgCylRange entry within 20. With SetRanges' 40-wide steps, values from
                 ' 60 up match one. mgcells is set only on a match, so with no match it keeps the
                 ' previous row's value. 680 and above map to 680.
                 If mgcyl < 680 Then
-                    For naxis = 0 To PublicVariables.MgCylRange.Length - 1
-                        If mgcyl - PublicVariables.MgCylRange(naxis) >= -20 And mgcyl - PublicVariables.MgCylRange(naxis) <= 20 Then
-                            mgcells = PublicVariables.MgCylRange(naxis)
+                    For tableIndex = 0 To PublicVariables.MgCylRange.Length - 1
+                        If mgcyl - PublicVariables.MgCylRange(tableIndex) >= -20 And mgcyl - PublicVariables.MgCylRange(tableIndex) <= 20 Then
+                            mgcells = PublicVariables.MgCylRange(tableIndex)
                             Exit For
                         End If
                     Next
                 Else
                     mgcells = 680
                 End If
-                If I15 = True Then
+                If peMode = True Then
                     ' Once TP reaches the enable threshold for this RPM cell, the run's start time
                     ' is held and elapsed time grows row by row. Dropping below the threshold
                     ' resets both. The estimate is the base PE A/F for the coolant temperature
                     ' plus the TP and time offsets.
                     peTPS = TableInformation.GetPEEnableTPS(rpmcells)
                     If Val(PublicVariables.ScanData(TPSs, j)) >= peTPS Then
-                        If TPScalc = False Then TPSstart = Pltim
+                        If TPScalc = False Then TPSstart = scanSeconds
                         TPScalc = True
-                        PETLmetime = Pltim - TPSstart
-                        APw = TableInformation.GetBasePEAF(Val(PublicVariables.ScanData(ect, j)))
-                        Pwf = APw
+                        PETLmetime = scanSeconds - TPSstart
+                        basePEAF = TableInformation.GetBasePEAF(Val(PublicVariables.ScanData(ect, j)))
+                        estAF = basePEAF
                         PEvsTP = TableInformation.GetPEvsTPS(Val(PublicVariables.ScanData(TPSs, j)))
-                        Pwf = Pwf + PEvsTP
+                        estAF = estAF + PEvsTP
                         PEvsTi = TableInformation.GetPEvsTime(rpmcells, PETLmetime)
-                        Pwf = Pwf + PEvsTi
+                        estAF = estAF + PEvsTi
                     Else
-                        Pwf = 0
+                        estAF = 0
                         PETLmetime = 0
                         TPScalc = False
                     End If
@@ -1126,38 +1124,38 @@ Friend Module Module1
                 Next
                 ' Missing columns hold 1000, so below 100 means the column was found.
                 If iatPID < 100 Then
-                    estVE = Cell_Calculations.EstimatedVE(Val(PublicVariables.ScanData(iatPID, j)), Val(PublicVariables.ScanData(rpmPID, j)), GL / 1000)
+                    estVE = Cell_Calculations.EstimatedVE(Val(PublicVariables.ScanData(iatPID, j)), Val(PublicVariables.ScanData(rpmPID, j)), gramsPerSecond / 1000)
                     strVE = estVE.ToString
                 Else
                     strVE = "-"
                 End If
                 If LTFT < 100 And STFT < 100 Then
-                    Dim wofff As Double = Val(PublicVariables.ScanData(LTFT, j)) + Val(PublicVariables.ScanData(STFT, j))
-                    fuleta = wofff.ToString
+                    Dim ftSum As Double = Val(PublicVariables.ScanData(LTFT, j)) + Val(PublicVariables.ScanData(STFT, j))
+                    totalFT = ftSum.ToString
                 Else
-                    fuleta = "-"
+                    totalFT = "-"
                 End If
-                If I15 = True Then
-                    tempstr = tempstr & "," & APw.ToString & "," & PEvsTP.ToString & "," & PETLmetime & "," & _
-                        PEvsTi.ToString & "," & Pwf.ToString & ",0"
+                If peMode = True Then
+                    tempstr = tempstr & "," & basePEAF.ToString & "," & PEvsTP.ToString & "," & PETLmetime & "," & _
+                        PEvsTi.ToString & "," & estAF.ToString & ",0"
                 Else
-                    tempstr = tempstr & "," & mgcyl.ToString & "," & mgcells.ToString & "," & rpmcells.ToString & "," & strVE & "," & fuleta
+                    tempstr = tempstr & "," & mgcyl.ToString & "," & mgcells.ToString & "," & rpmcells.ToString & "," & strVE & "," & totalFT
                 End If
                 ' After the For loop, i is ScanDataColumnCount + 1, the first free column.
                 PublicVariables.GridData(i, j) = mgcyl.ToString
                 PublicVariables.GridData(i + 1, j) = mgcells
                 PublicVariables.GridData(i + 2, j) = rpmcells
                 PublicVariables.GridData(i + 3, j) = strVE
-                PublicVariables.GridData(i + 4, j) = fuleta
+                PublicVariables.GridData(i + 4, j) = totalFT
 
-                If I15 = True Then
-                    PublicVariables.GridData(i + 5, j) = Pwf
+                If peMode = True Then
+                    PublicVariables.GridData(i + 5, j) = estAF
                 End If
 
                 fs.WriteLine(tempstr)
 
             Next
-            If I15 = True Then
+            If peMode = True Then
                 ' GridColumnCount is the last column index. With 20 scan columns (last index 19),
                 ' adding 5 gives 24, which is i + 4 with i = 20.
                 PublicVariables.GridColumnCount = PublicVariables.ScanDataColumnCount + 6
@@ -1300,9 +1298,9 @@ Friend Module Module1
         Dim tempstr As String
         Dim tempstr1 As String
         Dim strDataAverage As String
-        Dim crnt As Single
-        Dim hpfta As Single
-        Dim hpfcells As Single
+        Dim mafValue As Single
+        Dim tableHertz As Single
+        Dim ltftValue As Single
         Dim NewVal As Single
         Dim CellAdjust As Single
         Dim Avg_FT As Single
@@ -1312,13 +1310,13 @@ Friend Module Module1
         Dim LastFTCell As Integer
         Dim CellVariance As Single
         Dim BlendValue As Single
-        Dim b15 As Long
+        Dim rpmCell As Long
         Dim mafcell As Integer
-        Dim sp As Integer
-        Dim jp As Integer
-        Dim ep As Integer
-        Dim pddr As Single
-        Dim errorgen As String
+        Dim oldValueWidth As Integer
+        Dim adjustmentWidth As Integer
+        Dim averageWidth As Integer
+        Dim FTave As Single
+        Dim strFTave As String
         Dim strfuelCells As String
         ' Work array with one column per MAF table row, 0 to 80. Row 0 sums fuel trim, 1 holds the
         ' matched cell's Hz and 2 counts hits (-1 marks a cell filled by ContinueCorrection). Row
@@ -1330,8 +1328,8 @@ Friend Module Module1
         ' Row 4 holds the highest TP % seen and row 5 the lowest.
         Dim PEArray(6, 16) As Single
         Dim MAF_Location As Long
-        Dim chbc As Boolean
-        Dim eAF As Boolean
+        Dim thirdGearOnly As Boolean
+        Dim inThirdGear As Boolean
         Dim SkipCell As Boolean
         Dim ProblemFound As Boolean
         Dim icount2 As Integer
@@ -1347,14 +1345,14 @@ Friend Module Module1
         ' defaulting to 0 fall back to the first column instead.
         Dim RPM As Integer = 100
         Dim GEAR As Integer = 100
-        Dim mgcy As Integer = 100
+        Dim mapkPa As Integer = 100
         Dim TPS As Integer = 100
         Dim boost As Boolean = False
         Dim TPSFound As Boolean = False
-        Dim mAFP As Integer = 0 'm=MAP p=PID A=Air F=Fuel P=Pressure
+        Dim AFR As Integer = 0
         ' The report path replaces the last three characters of the save path, so "maf.csv"
         ' becomes "maf.txt". This assumes a three-letter extension.
-        Dim epsilon As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
+        Dim reportPath As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
 
         For i = 0 To PublicVariables.ScanDataColumnCount
             If PublicVariables.ScanData(i, 0).ToUpper = "LTFT" Then ltft = i
@@ -1364,7 +1362,7 @@ Friend Module Module1
             If PublicVariables.ScanData(i, 0).ToUpper = "RPM" Then RPM = i
             If PublicVariables.ScanData(i, 0).ToUpper = "GEAR" Then GEAR = i
             If PublicVariables.ScanData(i, 0).ToUpper = "MAP(KPA)" Then
-                mgcy = i
+                mapkPa = i
                 boost = True
             End If
             If PublicVariables.ScanData(i, 0).ToUpper = "TP %" Then
@@ -1372,12 +1370,12 @@ Friend Module Module1
                 TPSFound = True
             End If
             ' Unlike the other column matches, this one is case-sensitive.
-            If PublicVariables.ScanData(i, 0) = "A/F" Then mAFP = i
+            If PublicVariables.ScanData(i, 0) = "A/F" Then AFR = i
         Next
 
         Try
             sw = New StreamWriter(SaveFileAs)
-            sw2 = New StreamWriter(epsilon)
+            sw2 = New StreamWriter(reportPath)
         Catch ex As Exception
             MsgBox("Error opening files..." & vbCrLf & vbCrLf & ex.Message)
             Exit Function
@@ -1386,9 +1384,9 @@ Friend Module Module1
         ' The third-gear restriction applies only when a GEAR column exists, and the INI default
         ' is True. It limits only the PE statistics, not which rows count toward fuel trim.
         If GEAR < 100 Then
-            chbc = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
+            thirdGearOnly = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
         Else
-            chbc = False
+            thirdGearOnly = False
         End If
 
         ' Read in the data
@@ -1398,8 +1396,8 @@ Friend Module Module1
             ' therefore adds LTFT alone unless the option is active, even though that branch tests
             ' STFTOptionEnabled.
             If PublicVariables.STFTOptionActive Then Avg_FT = Val(PublicVariables.ScanData(STFT, a))
-            crnt = Val(PublicVariables.ScanData(maf, a))
-            hpfcells = Val(PublicVariables.ScanData(ltft, a))
+            mafValue = Val(PublicVariables.ScanData(maf, a))
+            ltftValue = Val(PublicVariables.ScanData(ltft, a))
 
             '
             'Check the FT Cell filter
@@ -1416,7 +1414,7 @@ Friend Module Module1
             'Check the MafVoltage or Freq filter
             '
             If PublicVariables.MafFreqOptionActive = True Then
-                If crnt < PublicVariables.LowFreqRange Or crnt > PublicVariables.HighFreqRange Then
+                If mafValue < PublicVariables.LowFreqRange Or mafValue > PublicVariables.HighFreqRange Then
                     GoTo skiphit
                 End If
             End If
@@ -1443,14 +1441,14 @@ Friend Module Module1
             End If
 
             ' Check 3rd gear
-            If chbc = True Then
+            If thirdGearOnly = True Then
                 If PublicVariables.ScanData(GEAR, a) = 3 Then
-                    eAF = True
+                    inThirdGear = True
                 Else
-                    eAF = False
+                    inThirdGear = False
                 End If
             Else
-                eAF = True
+                inThirdGear = True
             End If
 
             ' Find hits on the PE_Enable_TPS table for PE data
@@ -1458,47 +1456,47 @@ Friend Module Module1
                 ' Rows with MAP strictly between 97 and 102 and RPM above 600 are taken as the
                 ' point where boost begins. These rows are gathered before the A/F filter, so a
                 ' row the A/F filter later drops still counts here.
-                If PublicVariables.ScanData(mgcy, a) > 97 And PublicVariables.ScanData(mgcy, a) < 102 And PublicVariables.ScanData(RPM, a) > 600 And eAF Then
+                If PublicVariables.ScanData(mapkPa, a) > 97 And PublicVariables.ScanData(mapkPa, a) < 102 And PublicVariables.ScanData(RPM, a) > 600 And inThirdGear Then
                     ' Only rows where TP has not dropped since the previous row add to the
                     ' averages. High and low TP below take every qualifying row.
                     If Val(PublicVariables.ScanData(TPS, a - 1)) <= Val(PublicVariables.ScanData(TPS, a)) Then
-                        b15 = Cell_Calculations.GetRPMCell(PublicVariables.ScanData(RPM, a), True)
-                        PEArray(0, b15) = PEArray(0, b15) + CDbl(PublicVariables.ScanData(TPS, a))
-                        PEArray(1, b15) = PEArray(1, b15) + CDbl(PublicVariables.ScanData(RPM, a))
-                        PEArray(2, b15) = PEArray(2, b15) + crnt
-                        PEArray(3, b15) = PEArray(3, b15) + 1
+                        rpmCell = Cell_Calculations.GetRPMCell(PublicVariables.ScanData(RPM, a), True)
+                        PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(TPS, a))
+                        PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, a))
+                        PEArray(2, rpmCell) = PEArray(2, rpmCell) + mafValue
+                        PEArray(3, rpmCell) = PEArray(3, rpmCell) + 1
                     End If
-                    If PEArray(4, b15) < PublicVariables.ScanData(TPS, a) Then PEArray(4, b15) = PublicVariables.ScanData(TPS, a)
+                    If PEArray(4, rpmCell) < PublicVariables.ScanData(TPS, a) Then PEArray(4, rpmCell) = PublicVariables.ScanData(TPS, a)
                     ' 0 marks an empty low-TP slot. It is seeded with 100 so the next line can
                     ' take the minimum.
-                    If PEArray(5, b15) = 0 Then PEArray(5, b15) = 100
-                    If PEArray(5, b15) > PublicVariables.ScanData(TPS, a) Then PEArray(5, b15) = PublicVariables.ScanData(TPS, a)
+                    If PEArray(5, rpmCell) = 0 Then PEArray(5, rpmCell) = 100
+                    If PEArray(5, rpmCell) > PublicVariables.ScanData(TPS, a) Then PEArray(5, rpmCell) = PublicVariables.ScanData(TPS, a)
                 End If
             End If
 
             ' Check the A/F Filter
             '
             If PublicVariables.AirFuelFilterActive = True Then
-                If Not PublicVariables.ScanData(mAFP, a) Is Nothing Then
-                    If Val(PublicVariables.ScanData(mAFP, a).ToString) < PublicVariables.AirFuelFilterLow _
-                        Or Val(PublicVariables.ScanData(mAFP, a).ToString) > PublicVariables.AirFuelFilterHigh Then
+                If Not PublicVariables.ScanData(AFR, a) Is Nothing Then
+                    If Val(PublicVariables.ScanData(AFR, a).ToString) < PublicVariables.AirFuelFilterLow _
+                        Or Val(PublicVariables.ScanData(AFR, a).ToString) > PublicVariables.AirFuelFilterHigh Then
                         GoTo skiphit
                     End If
                 End If
             End If
 
             For b = 0 To 80
-                crnt = Val(PublicVariables.ScanData(maf, a))
-                hpfta = Val(PublicVariables.MAFTable(0, b))
+                mafValue = Val(PublicVariables.ScanData(maf, a))
+                tableHertz = Val(PublicVariables.MAFTable(0, b))
                 ' The first MAF table row whose Hz is within 62.5 of the logged value takes the
                 ' hit, so each scan row adds to at most one cell.
-                If crnt - hpfta >= -62.5 And crnt - hpfta <= 62.5 Then
+                If mafValue - tableHertz >= -62.5 And mafValue - tableHertz <= 62.5 Then
                     mafcell = PublicVariables.MAFTable(0, b)
                     If PublicVariables.UseCloseCellChecking = True Then
                         ' The narrower window is 15.625, a quarter of 62.5. A row outside it
                         ' leaves the loop without a hit instead of trying the next table row, so
                         ' the row is dropped.
-                        If crnt - hpfta >= -15.625 And crnt - hpfta <= 15.625 Then
+                        If mafValue - tableHertz >= -15.625 And mafValue - tableHertz <= 15.625 Then
                         Else
                             Exit For
                         End If
@@ -1507,9 +1505,9 @@ Friend Module Module1
                     myArray(1, b) = mafcell
                     myArray(2, b) = myArray(2, b) + 1
                     If PublicVariables.STFTOptionEnabled Then
-                        myArray(0, b) = myArray(0, b) + (hpfcells + Avg_FT)
+                        myArray(0, b) = myArray(0, b) + (ltftValue + Avg_FT)
                     Else
-                        myArray(0, b) = myArray(0, b) + hpfcells
+                        myArray(0, b) = myArray(0, b) + ltftValue
                     End If
                     myArray(3, b) = 1
                     Exit For
@@ -1657,13 +1655,13 @@ skiphit:
         If PublicVariables.UsePESection And Not TPS = 100 And Not RPM = 100 Then
             sw2.WriteLine("      ======     Boost, TP %, and PE Information     =====  ")
             sw2.WriteLine("  ")
-            b15 = 0
+            rpmCell = 0
             icount2 = 0
             For y = 0 To 16
                 ' A cell needs at least three rows before it is reported.
                 If PEArray(3, y) > 2 Then
                     icount2 = icount2 + 1
-                    sw2.WriteLine("RPM Cell: " & b15.ToString & "   Average TPS: " & _
+                    sw2.WriteLine("RPM Cell: " & rpmCell.ToString & "   Average TPS: " & _
                     Format(PEArray(0, y) / PEArray(3, y), "##.####") & "   High TPS: " & _
                     Format(PEArray(4, y), "##.####") & "   Low TPS: " & _
                     Format(PEArray(5, y), "##.####"))
@@ -1672,7 +1670,7 @@ skiphit:
                     sw2.WriteLine("  ")
                 End If
                 ' Labels step by 400, so slot y prints as RPM y x 400.
-                b15 = b15 + 400
+                rpmCell = rpmCell + 400
             Next
             sw2.WriteLine("  ")
             If icount2 > 0 Then
@@ -1680,7 +1678,7 @@ skiphit:
                 sw2.WriteLine("in the PE_Enable_TPS table.")
                 sw2.WriteLine(" ")
                 sw2.WriteLine("This was figured by averaging the TP% in each row where the MAP kPa was ")
-                If chbc = True Then
+                If thirdGearOnly = True Then
                     sw2.WriteLine("between 97 & 102, the TP% was the same or higher than the previous ")
                     sw2.WriteLine("scanned row, and the transmission was in 3rd gear.")
                 Else
@@ -1921,7 +1919,7 @@ skiphit:
             Else
                 'Begin new fuel trim pid insert 
 
-                pddr = myArray(6, y)
+                FTave = myArray(6, y)
                 NewVal = myArray(5, y)
 
                 If Len(PublicVariables.MAFTable(0, y).ToString) = 4 Then
@@ -1932,30 +1930,30 @@ skiphit:
 
                 ' A negative average prints one character wider, so the padding widths shift by
                 ' one to keep the columns aligned.
-                If pddr < 0 Then
-                    sp = 16
+                If FTave < 0 Then
+                    oldValueWidth = 16
                 Else
-                    sp = 17
+                    oldValueWidth = 17
                 End If
 
-                If pddr < 0 Then
-                    jp = 22
+                If FTave < 0 Then
+                    adjustmentWidth = 22
                 Else
-                    jp = 21
+                    adjustmentWidth = 21
                 End If
 
-                If pddr < 0 Then
-                    ep = 17
+                If FTave < 0 Then
+                    averageWidth = 17
                 Else
-                    ep = 17
+                    averageWidth = 17
                 End If
 
-                errorgen = pddr.ToString
+                strFTave = FTave.ToString
                 sw2.WriteLine("Hertz " & PublicVariables.MAFTable(0, y) & _
                     Space(ictr - (Len(PublicVariables.MAFTable(0, y).ToString) + 6)) & _
-                    PublicVariables.MAFTable(1, y) & Space(sp - Len(PublicVariables.MAFTable(1, y))) & _
-                    errorgen & Space(ep - Len(errorgen)) & myArray(4, y).ToString & _
-                    Space(jp - Len(myArray(4, y).ToString)) & NewVal.ToString & Space(20 - NewVal.ToString.Length) & _
+                    PublicVariables.MAFTable(1, y) & Space(oldValueWidth - Len(PublicVariables.MAFTable(1, y))) & _
+                    strFTave & Space(averageWidth - Len(strFTave)) & myArray(4, y).ToString & _
+                    Space(adjustmentWidth - Len(myArray(4, y).ToString)) & NewVal.ToString & Space(20 - NewVal.ToString.Length) & _
                     myArray(2, y).ToString & Space(10 - myArray(2, y).ToString.Length) & _
                     myArray(7, y) & "%")
 
@@ -1984,9 +1982,9 @@ skiphit:
         blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & _
             vbCrLf & vbCrLf & "An explanation of the changes has been saved as" & _
-            vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
+            vbCrLf & reportPath & vbCrLf & "Do you want to view the report now?", "Open Report?", _
             MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Shell("notepad.exe " & epsilon, AppWinStyle.MaximizedFocus)
+            Shell("notepad.exe " & reportPath, AppWinStyle.MaximizedFocus)
         End If
 
         Return blnReturn
@@ -1998,18 +1996,18 @@ skiphit:
         Dim icount As Integer
         Dim blnReturn As Boolean
         Dim FTave As Single
-        Dim ia As Integer
-        Dim ja As Integer
-        Dim ke As Single
-        Dim ij As Integer
-        Dim ei As Integer
-        Dim ers As String
+        Dim averageWidth As Integer
+        Dim oldValueWidth As Integer
+        Dim CellAdjust As Single
+        Dim adjustmentWidth As Integer
+        Dim adjustmentPadding As Integer
+        Dim DetailsRowString As String
         Dim debugfile As StreamWriter
-        Dim epsilon As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
+        Dim reportPath As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
         Dim debugfilepath As String = Application.StartupPath & "\tmp.csv"
-        Dim Pr As String
-        Dim Tp As Integer
-        Dim bSD As Integer
+        Dim RowString As String
+        Dim rpmStep As Integer
+        Dim kpaStep As Integer
         Dim mapValue As Single
         Dim ltftValue As Single
         Dim rpmValue As Single
@@ -2017,8 +2015,8 @@ skiphit:
         Dim rpmCell As Single
         Dim kpaRow As Integer
         Dim rpmCol As Integer
-        Dim selct As Integer
-        Dim ftb As Integer
+        Dim nearestKpa As Integer
+        Dim nearestRpm As Integer
         Dim ltft As Integer = 0
         Dim maf As Integer = 100
         Dim mapkPa As Integer = 0
@@ -2036,7 +2034,7 @@ skiphit:
         ' last MAP seen, 3 the average trim, 4 the adjustment and 5 the new VE value.
         Dim myArray(5, 15, 17) As Single
         Dim PEArray(6, 16) As Single
-        Dim sC As String
+        Dim hexValue As String
         Dim sw As StreamWriter
         Dim sw2 As StreamWriter
 
@@ -2055,7 +2053,7 @@ skiphit:
 
         Try
             sw = New StreamWriter(SaveFileAs)
-            sw2 = New StreamWriter(epsilon)
+            sw2 = New StreamWriter(reportPath)
             If PublicVariables.ShowVEDetails Then
                 debugfile = New StreamWriter(debugfilepath)
                 PublicVariables.NewVEPath = SaveFileAs
@@ -2159,15 +2157,15 @@ skiphit:
                 ' Finds the nearest multiple of 400 within 199.99, so 2150 rpm matches 2000,
                 ' column 5. A value exactly halfway, such as 2200, matches none. rpmCol then ends
                 ' at 17, which the output loop (columns 0 to 16) never reads.
-                For Tp = 0 To 6400 Step 400
-                    If rpmValue - Tp >= -199.99 And rpmValue - Tp <= 199.99 Then
-                        ftb = Tp
+                For rpmStep = 0 To 6400 Step 400
+                    If rpmValue - rpmStep >= -199.99 And rpmValue - rpmStep <= 199.99 Then
+                        nearestRpm = rpmStep
                         Exit For
                     End If
                     rpmCol = rpmCol + 1
                 Next
             Else
-                ftb = 6400
+                nearestRpm = 6400
                 rpmCol = 16
             End If
 
@@ -2175,20 +2173,20 @@ skiphit:
             If mapValue > 20 And mapValue < 140 Then
                 ' Finds the nearest 10 kPa within 5, and the first match wins, so 25 goes to 20
                 ' (row 0). At or below 20 the row is 0, and at or above 140 it is 12.
-                For bSD = 20 To 140 Step 10
-                    If mapValue - bSD >= -5 And mapValue - bSD <= 5 Then
-                        selct = bSD
+                For kpaStep = 20 To 140 Step 10
+                    If mapValue - kpaStep >= -5 And mapValue - kpaStep <= 5 Then
+                        nearestKpa = kpaStep
                         Exit For
                     End If
                     kpaRow = kpaRow + 1
                 Next
             Else
                 If mapValue <= 20 Then
-                    selct = 20
+                    nearestKpa = 20
                     kpaRow = 0
                 End If
                 If mapValue >= 140 Then
-                    selct = 140
+                    nearestKpa = 140
                     kpaRow = 12
                 End If
             End If
@@ -2344,84 +2342,85 @@ skiphit:
         sw2.WriteLine("MAP kPa  |  RPM Cell  |  Old Value  |  Average FT  |  Adjustment Amount  |  New Value   |  Hits  ")
         sw2.WriteLine("=======================================================================================================")
 
-        For bSD = 0 To 12
-            ' Row bSD is labelled (bSD + 2) x 10, so row 0 is 20 kPa and row 12 is 140 kPa.
-            Pr = "kPa " & ((bSD + 2) * 10)
-            If PublicVariables.ShowVEDetails Then ers = "kPa " & ((bSD + 2) * 10)
-            For Tp = 0 To 16
+        For kpaStep = 0 To 12
+            ' Row kpaStep is labelled (kpaStep + 2) x 10, so row 0 is 20 kPa and row 12 is 140
+            ' kPa.
+            RowString = "kPa " & ((kpaStep + 2) * 10)
+            If PublicVariables.ShowVEDetails Then DetailsRowString = "kPa " & ((kpaStep + 2) * 10)
+            For rpmStep = 0 To 16
                 ' A cell with no hits keeps its table value, whatever the HitCountOption.
-                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption And myArray(0, bSD, Tp) > 0 Then
-                    FTave = myArray(1, bSD, Tp) / myArray(0, bSD, Tp)
-                    myArray(3, bSD, Tp) = FTave
-                    ers = ers & "," & myArray(3, bSD, Tp).ToString
+                If myArray(0, kpaStep, rpmStep) >= PublicVariables.HitCountOption And myArray(0, kpaStep, rpmStep) > 0 Then
+                    FTave = myArray(1, kpaStep, rpmStep) / myArray(0, kpaStep, rpmStep)
+                    myArray(3, kpaStep, rpmStep) = FTave
+                    DetailsRowString = DetailsRowString & "," & myArray(3, kpaStep, rpmStep).ToString
 
                     ' With an average trim of -3, VE 60 and modifier 100: -3/100 x 60 = -1.8, so
                     ' the new value is 58.2.
-                    ke = FTave / 100 * PublicVariables.VETable(bSD, Tp)
-                    ke = ke * (PublicVariables.ModificationModifier / 100)
-                    myArray(4, bSD, Tp) = ke
+                    CellAdjust = FTave / 100 * PublicVariables.VETable(kpaStep, rpmStep)
+                    CellAdjust = CellAdjust * (PublicVariables.ModificationModifier / 100)
+                    myArray(4, kpaStep, rpmStep) = CellAdjust
 
-                    ia = 15
+                    averageWidth = 15
                     ' A negative average prints one character wider, so these widths shift by one.
                     If FTave < 0 Then
-                        ja = 14 : ij = 23
+                        oldValueWidth = 14 : adjustmentWidth = 23
                     Else
-                        ja = 15 : ij = 22
+                        oldValueWidth = 15 : adjustmentWidth = 22
                     End If
 
-                    Dim ek As Boolean
+                    Dim SkipCell As Boolean
 
-                    ek = False
+                    SkipCell = False
 
                     '
                     ' Is this a VarianceScan
                     '
                     If PublicVariables.VarienceEnabled = True Then
-                        If myArray(3, bSD, Tp) < PublicVariables.VarienceHigh And _
-                           myArray(3, bSD, Tp) > PublicVariables.VarienceLow Then
-                            ek = True
+                        If myArray(3, kpaStep, rpmStep) < PublicVariables.VarienceHigh And _
+                           myArray(3, kpaStep, rpmStep) > PublicVariables.VarienceLow Then
+                            SkipCell = True
 
                         End If
                     End If
 
                     'Set the new value and backup value
                     '
-                    If ek = True Then
+                    If SkipCell = True Then
                         ' A variance-skipped cell keeps its old value and shows a zero adjustment.
-                        MakeCell = PublicVariables.VETable(bSD, Tp)
-                        myArray(4, bSD, Tp) = 0
-                        ia = 16
-                        ei = ij - 2
+                        MakeCell = PublicVariables.VETable(kpaStep, rpmStep)
+                        myArray(4, kpaStep, rpmStep) = 0
+                        averageWidth = 16
+                        adjustmentPadding = adjustmentWidth - 2
                     Else
-                        MakeCell = PublicVariables.VETable(bSD, Tp) + ke
-                        ei = ij - ke.ToString.Length
+                        MakeCell = PublicVariables.VETable(kpaStep, rpmStep) + CellAdjust
+                        adjustmentPadding = adjustmentWidth - CellAdjust.ToString.Length
                     End If
 
-                    myArray(5, bSD, Tp) = MakeCell
-                    sw2.WriteLine("  " & (bSD + 2) * 10 & Space(11 - ((bSD + 2) * 10).ToString.Length) & _
-                        (Tp * 400).ToString & Space(11 - (Tp * 400).ToString.Length) & _
-                        PublicVariables.VETable(bSD, Tp).ToString & Space(ja - PublicVariables.VETable(bSD, Tp).ToString.Length) & _
-                        myArray(3, bSD, Tp).ToString & Space(ia - myArray(3, bSD, Tp).ToString.Length) & _
-                        myArray(4, bSD, Tp).ToString & Space(ei) & _
-                        myArray(5, bSD, Tp).ToString & Space(16 - MakeCell.ToString.Length) & myArray(0, bSD, Tp).ToString)
+                    myArray(5, kpaStep, rpmStep) = MakeCell
+                    sw2.WriteLine("  " & (kpaStep + 2) * 10 & Space(11 - ((kpaStep + 2) * 10).ToString.Length) & _
+                        (rpmStep * 400).ToString & Space(11 - (rpmStep * 400).ToString.Length) & _
+                        PublicVariables.VETable(kpaStep, rpmStep).ToString & Space(oldValueWidth - PublicVariables.VETable(kpaStep, rpmStep).ToString.Length) & _
+                        myArray(3, kpaStep, rpmStep).ToString & Space(averageWidth - myArray(3, kpaStep, rpmStep).ToString.Length) & _
+                        myArray(4, kpaStep, rpmStep).ToString & Space(adjustmentPadding) & _
+                        myArray(5, kpaStep, rpmStep).ToString & Space(16 - MakeCell.ToString.Length) & myArray(0, kpaStep, rpmStep).ToString)
                 Else
                     'No hits were found for this cell so leave it alone
                     FTave = 10000
-                    MakeCell = PublicVariables.VETable(bSD, Tp)
-                    myArray(3, bSD, Tp) = 0
-                    myArray(5, bSD, Tp) = MakeCell
+                    MakeCell = PublicVariables.VETable(kpaStep, rpmStep)
+                    myArray(3, kpaStep, rpmStep) = 0
+                    myArray(5, kpaStep, rpmStep) = MakeCell
                 End If
                 ' 10000 marks a cell with too few hits. It prints "-" in the details file and both
                 ' of its stored values are zeroed.
                 If FTave = 10000 Then
-                    myArray(3, bSD, Tp) = 0
-                    myArray(4, bSD, Tp) = 0
-                    ers = ers & ",-"
+                    myArray(3, kpaStep, rpmStep) = 0
+                    myArray(4, kpaStep, rpmStep) = 0
+                    DetailsRowString = DetailsRowString & ",-"
                 End If
-                Pr = Pr & "," & MakeCell.ToString
+                RowString = RowString & "," & MakeCell.ToString
             Next
-            If PublicVariables.ShowVEDetails Then debugfile.WriteLine(ers)
-            sw.WriteLine(Pr)
+            If PublicVariables.ShowVEDetails Then debugfile.WriteLine(DetailsRowString)
+            sw.WriteLine(RowString)
         Next
 
         'close the files, providing that the innards are flushed properly...
@@ -2435,12 +2434,12 @@ skiphit:
 
             ' Binary layout is RPM-major: for each of 17 RPM columns, all 13 kPa rows, two bytes
             ' each. That is 442 bytes from VE_Location, first two hex digits first.
-            For Tp = 0 To 16
-                For bSD = 0 To 12
-                    sC = Bin_Mod.AdjustBinaryValue(myArray(5, bSD, Tp), False)
-                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(sC.Substring(0, 2), 16)
+            For rpmStep = 0 To 16
+                For kpaStep = 0 To 12
+                    hexValue = Bin_Mod.AdjustBinaryValue(myArray(5, kpaStep, rpmStep), False)
+                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(hexValue.Substring(0, 2), 16)
                     VE_Location = VE_Location + 1
-                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(sC.Substring(2, 2), 16)
+                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(hexValue.Substring(2, 2), 16)
                     VE_Location = VE_Location + 1
                 Next
             Next
@@ -2455,16 +2454,16 @@ skiphit:
             ' the main loop, then this label, then the adjustments and their label.
             debugfile.WriteLine("Average,Fuel Trim , , , , , , , , , , , , , , , , ")
             debugfile.WriteLine(" , , , , , , , , , , , , , , , , , ")
-            For bSD = 0 To 12
-                Pr = "kPa " & ((bSD + 2) * 10)
-                For Tp = 0 To 16
-                    If Not myArray(4, bSD, Tp) = 0 Then
-                        Pr = Pr & "," & myArray(4, bSD, Tp).ToString
+            For kpaStep = 0 To 12
+                RowString = "kPa " & ((kpaStep + 2) * 10)
+                For rpmStep = 0 To 16
+                    If Not myArray(4, kpaStep, rpmStep) = 0 Then
+                        RowString = RowString & "," & myArray(4, kpaStep, rpmStep).ToString
                     Else
-                        Pr = Pr & ",-"
+                        RowString = RowString & ",-"
                     End If
                 Next
-                debugfile.WriteLine(Pr)
+                debugfile.WriteLine(RowString)
             Next
             debugfile.WriteLine("Adjustment,Amount , , , , , , , , , , , , , , , , ")
             debugfile.WriteLine(" , , , , , , , , , , , , , , , , , ")
@@ -2476,9 +2475,9 @@ skiphit:
         blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & vbCrLf & _
                 vbCrLf & "An explanation of the changes has been saved as" & _
-                vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
+                vbCrLf & reportPath & vbCrLf & "Do you want to view the report now?", "Open Report?", _
                 MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Shell("notepad.exe " & epsilon, AppWinStyle.MaximizedFocus)
+            Shell("notepad.exe " & reportPath, AppWinStyle.MaximizedFocus)
         End If
 
         Return blnReturn
@@ -2488,18 +2487,18 @@ skiphit:
         Dim icount As Integer
         Dim blnReturn As Boolean
         Dim FTave As Single
-        Dim ia As Integer
-        Dim ja As Integer
-        Dim ke As Single
-        Dim ij As Integer
-        Dim ei As Integer
-        Dim ers As String
+        Dim averageWidth As Integer
+        Dim oldValueWidth As Integer
+        Dim CellAdjust As Single
+        Dim adjustmentWidth As Integer
+        Dim adjustmentPadding As Integer
+        Dim DetailsRowString As String
         Dim debugfile As StreamWriter
-        Dim epsilon As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
+        Dim reportPath As String = SaveFileAs.Substring(0, (SaveFileAs.Length - 3)) & "txt"
         Dim debugfilepath As String = Application.StartupPath & "\tmp.csv"
-        Dim Pr As String
-        Dim Tp As Integer
-        Dim bSD As Integer
+        Dim RowString As String
+        Dim rpmStep As Integer
+        Dim kpaStep As Integer
         Dim mapValue As Single
         Dim ltftValue As Single
         Dim rpmValue As Single
@@ -2507,8 +2506,8 @@ skiphit:
         Dim rpmCell As Single
         Dim kpaRow As Integer
         Dim rpmCol As Integer
-        Dim selct As Integer
-        Dim ftb As Integer
+        Dim nearestKpa As Integer
+        Dim nearestRpm As Integer
         Dim ltft As Integer = 0
         Dim maf As Integer = 100
         Dim mapkPa As Integer = 0
@@ -2524,7 +2523,7 @@ skiphit:
         Dim chbc As Boolean
         Dim myArray(5, 15, 17) As Single
         Dim PEArray(6, 16) As Single
-        Dim sC As String
+        Dim hexValue As String
         Dim sw As StreamWriter
         Dim sw2 As StreamWriter
 
@@ -2543,7 +2542,7 @@ skiphit:
 
         Try
             sw = New StreamWriter(SaveFileAs)
-            sw2 = New StreamWriter(epsilon)
+            sw2 = New StreamWriter(reportPath)
             If PublicVariables.ShowVEDetails Then
                 debugfile = New StreamWriter(debugfilepath)
                 PublicVariables.NewVEPath = SaveFileAs
@@ -2642,15 +2641,15 @@ skiphit:
 
             ' Find the RPM column
             If rpmValue < 6400 Then
-                For Tp = 0 To 6400 Step 400
-                    If rpmValue - Tp >= -199.99 And rpmValue - Tp <= 199.99 Then
-                        ftb = Tp
+                For rpmStep = 0 To 6400 Step 400
+                    If rpmValue - rpmStep >= -199.99 And rpmValue - rpmStep <= 199.99 Then
+                        nearestRpm = rpmStep
                         Exit For
                     End If
                     rpmCol = rpmCol + 1
                 Next
             Else
-                ftb = 6400
+                nearestRpm = 6400
                 rpmCol = 16
             End If
 
@@ -2658,16 +2657,16 @@ skiphit:
             If mapValue < 140 Then
                 ' This layout starts at 0 kPa, so the row index is kPa / 10 and there are 15 rows,
                 ' 0 to 140.
-                For bSD = 0 To 140 Step 10
-                    If mapValue - bSD >= -5 And mapValue - bSD <= 5 Then
-                        selct = bSD
+                For kpaStep = 0 To 140 Step 10
+                    If mapValue - kpaStep >= -5 And mapValue - kpaStep <= 5 Then
+                        nearestKpa = kpaStep
                         Exit For
                     End If
                     kpaRow = kpaRow + 1
                 Next
             Else
                 If mapValue >= 140 Then
-                    selct = 140
+                    nearestKpa = 140
                     kpaRow = 14
                 End If
             End If
@@ -2822,77 +2821,77 @@ skiphit:
         sw2.WriteLine("MAP kPa  |  RPM Cell  |  Old Value  |  Average FT  |  Adjustment Amount  |  New Value   |  Hits  ")
         sw2.WriteLine("=======================================================================================================")
 
-        For bSD = 0 To 14
-            ' Row bSD is labelled bSD x 10, so row 0 is 0 kPa and row 14 is 140 kPa.
-            Pr = "kPa " & (bSD * 10)
-            If PublicVariables.ShowVEDetails Then ers = "kPa " & (bSD * 10)
-            For Tp = 0 To 16
-                If myArray(0, bSD, Tp) >= PublicVariables.HitCountOption And myArray(0, bSD, Tp) > 0 Then
-                    FTave = myArray(1, bSD, Tp) / myArray(0, bSD, Tp)
-                    myArray(3, bSD, Tp) = FTave
-                    ers = ers & "," & myArray(3, bSD, Tp).ToString
+        For kpaStep = 0 To 14
+            ' Row kpaStep is labelled kpaStep x 10, so row 0 is 0 kPa and row 14 is 140 kPa.
+            RowString = "kPa " & (kpaStep * 10)
+            If PublicVariables.ShowVEDetails Then DetailsRowString = "kPa " & (kpaStep * 10)
+            For rpmStep = 0 To 16
+                If myArray(0, kpaStep, rpmStep) >= PublicVariables.HitCountOption And myArray(0, kpaStep, rpmStep) > 0 Then
+                    FTave = myArray(1, kpaStep, rpmStep) / myArray(0, kpaStep, rpmStep)
+                    myArray(3, kpaStep, rpmStep) = FTave
+                    DetailsRowString = DetailsRowString & "," & myArray(3, kpaStep, rpmStep).ToString
 
-                    ke = FTave / 100 * PublicVariables.VETable(bSD, Tp)
-                    ke = ke * (PublicVariables.ModificationModifier / 100)
-                    myArray(4, bSD, Tp) = ke
+                    CellAdjust = FTave / 100 * PublicVariables.VETable(kpaStep, rpmStep)
+                    CellAdjust = CellAdjust * (PublicVariables.ModificationModifier / 100)
+                    myArray(4, kpaStep, rpmStep) = CellAdjust
 
-                    ia = 15
+                    averageWidth = 15
                     If FTave < 0 Then
-                        ja = 14 : ij = 23
+                        oldValueWidth = 14 : adjustmentWidth = 23
                     Else
-                        ja = 15 : ij = 22
+                        oldValueWidth = 15 : adjustmentWidth = 22
                     End If
 
-                    Dim ek As Boolean
+                    Dim SkipCell As Boolean
 
-                    ek = False
+                    SkipCell = False
 
                     '
                     ' Is this a VarianceScan
                     '
                     If PublicVariables.VarienceEnabled = True Then
-                        If myArray(3, bSD, Tp) < PublicVariables.VarienceHigh And _
-                           myArray(3, bSD, Tp) > PublicVariables.VarienceLow Then
-                            ek = True
+                        If myArray(3, kpaStep, rpmStep) < PublicVariables.VarienceHigh And _
+                           myArray(3, kpaStep, rpmStep) > PublicVariables.VarienceLow Then
+                            SkipCell = True
 
                         End If
                     End If
 
                     'Set the new value and backup value
                     '
-                    If ek = True Then
-                        MakeCell = PublicVariables.VETable(bSD, Tp)
-                        myArray(4, bSD, Tp) = 0
-                        ia = 16
-                        ei = ij - 2
+                    If SkipCell = True Then
+                        MakeCell = PublicVariables.VETable(kpaStep, rpmStep)
+                        myArray(4, kpaStep, rpmStep) = 0
+                        averageWidth = 16
+                        adjustmentPadding = adjustmentWidth - 2
                     Else
-                        MakeCell = PublicVariables.VETable(bSD, Tp) + ke
-                        ei = ij - ke.ToString.Length
+                        MakeCell = PublicVariables.VETable(kpaStep, rpmStep) + CellAdjust
+                        adjustmentPadding = adjustmentWidth - CellAdjust.ToString.Length
                     End If
 
-                    myArray(5, bSD, Tp) = MakeCell
-                    sw2.WriteLine("  " & bSD * 10 & Space(11 - (bSD * 10).ToString.Length) & _
-                        (Tp * 400).ToString & Space(11 - (Tp * 400).ToString.Length) & _
-                        PublicVariables.VETable(bSD, Tp).ToString & Space(ja - PublicVariables.VETable(bSD, Tp).ToString.Length) & _
-                        myArray(3, bSD, Tp).ToString & Space(ia - myArray(3, bSD, Tp).ToString.Length) & _
-                        myArray(4, bSD, Tp).ToString & Space(ei) & _
-                        myArray(5, bSD, Tp).ToString & Space(16 - MakeCell.ToString.Length) & myArray(0, bSD, Tp).ToString)
+                    myArray(5, kpaStep, rpmStep) = MakeCell
+                    sw2.WriteLine("  " & kpaStep * 10 & Space(11 - (kpaStep * 10).ToString.Length) & _
+                        (rpmStep * 400).ToString & Space(11 - (rpmStep * 400).ToString.Length) & _
+                        PublicVariables.VETable(kpaStep, rpmStep).ToString & Space(oldValueWidth - PublicVariables.VETable(kpaStep, rpmStep).ToString.Length) & _
+                        myArray(3, kpaStep, rpmStep).ToString & Space(averageWidth - myArray(3, kpaStep, rpmStep).ToString.Length) & _
+                        myArray(4, kpaStep, rpmStep).ToString & Space(adjustmentPadding) & _
+                        myArray(5, kpaStep, rpmStep).ToString & Space(16 - MakeCell.ToString.Length) & myArray(0, kpaStep, rpmStep).ToString)
                 Else
                     'No hits were found for this cell so leave it alone
                     FTave = 10000
-                    MakeCell = PublicVariables.VETable(bSD, Tp)
-                    myArray(3, bSD, Tp) = 0
-                    myArray(5, bSD, Tp) = MakeCell
+                    MakeCell = PublicVariables.VETable(kpaStep, rpmStep)
+                    myArray(3, kpaStep, rpmStep) = 0
+                    myArray(5, kpaStep, rpmStep) = MakeCell
                 End If
                 If FTave = 10000 Then
-                    myArray(3, bSD, Tp) = 0
-                    myArray(4, bSD, Tp) = 0
-                    ers = ers & ",-"
+                    myArray(3, kpaStep, rpmStep) = 0
+                    myArray(4, kpaStep, rpmStep) = 0
+                    DetailsRowString = DetailsRowString & ",-"
                 End If
-                Pr = Pr & "," & MakeCell.ToString
+                RowString = RowString & "," & MakeCell.ToString
             Next
-            If PublicVariables.ShowVEDetails Then debugfile.WriteLine(ers)
-            sw.WriteLine(Pr)
+            If PublicVariables.ShowVEDetails Then debugfile.WriteLine(DetailsRowString)
+            sw.WriteLine(RowString)
         Next
 
         'close the files, providing that the innards are flushed properly...
@@ -2906,12 +2905,12 @@ skiphit:
 
             ' Same RPM-major layout as the 20 kPa export, but with 15 kPa rows: 255 cells, 510
             ' bytes.
-            For Tp = 0 To 16
-                For bSD = 0 To 14
-                    sC = Bin_Mod.AdjustBinaryValue(myArray(5, bSD, Tp), False)
-                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(sC.Substring(0, 2), 16)
+            For rpmStep = 0 To 16
+                For kpaStep = 0 To 14
+                    hexValue = Bin_Mod.AdjustBinaryValue(myArray(5, kpaStep, rpmStep), False)
+                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(hexValue.Substring(0, 2), 16)
                     VE_Location = VE_Location + 1
-                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(sC.Substring(2, 2), 16)
+                    PublicVariables.BinaryFile(VE_Location) = Convert.ToInt32(hexValue.Substring(2, 2), 16)
                     VE_Location = VE_Location + 1
                 Next
             Next
@@ -2924,16 +2923,16 @@ skiphit:
         If PublicVariables.ShowVEDetails = True Then
             debugfile.WriteLine("Average,Fuel Trim , , , , , , , , , , , , , , , , , , ")
             debugfile.WriteLine(" , , , , , , , , , , , , , , , , , , , ")
-            For bSD = 0 To 14
-                Pr = "kPa " & (bSD * 10)
-                For Tp = 0 To 16
-                    If Not myArray(4, bSD, Tp) = 0 Then
-                        Pr = Pr & "," & myArray(4, bSD, Tp).ToString
+            For kpaStep = 0 To 14
+                RowString = "kPa " & (kpaStep * 10)
+                For rpmStep = 0 To 16
+                    If Not myArray(4, kpaStep, rpmStep) = 0 Then
+                        RowString = RowString & "," & myArray(4, kpaStep, rpmStep).ToString
                     Else
-                        Pr = Pr & ",-"
+                        RowString = RowString & ",-"
                     End If
                 Next
-                debugfile.WriteLine(Pr)
+                debugfile.WriteLine(RowString)
             Next
             debugfile.WriteLine("Adjustment,Amount , , , , , , , , , , , , , , , , , , ")
             debugfile.WriteLine(" , , , , , , , , , , , , , , , , , , , ")
@@ -2944,9 +2943,9 @@ skiphit:
         blnReturn = True
         If MessageBox.Show("Finished exporting " & vbCrLf & SaveFileAs & vbCrLf & _
                 vbCrLf & "An explanation of the changes has been saved as" & _
-                vbCrLf & epsilon & vbCrLf & "Do you want to view the report now?", "Open Report?", _
+                vbCrLf & reportPath & vbCrLf & "Do you want to view the report now?", "Open Report?", _
                 MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Shell("notepad.exe " & epsilon, AppWinStyle.MaximizedFocus)
+            Shell("notepad.exe " & reportPath, AppWinStyle.MaximizedFocus)
         End If
 
         Return blnReturn
@@ -3026,27 +3025,27 @@ skiphit:
     ''' next to the executable. Any missing column stops it with a message.
     ''' </summary>
     Public Function CreateNewVETable()
-        Dim vEreturn As Single
-        Dim RPMs As Single
-        Dim crnt As Single
-        Dim mAFs As Single
-        Dim GL As Single
-        Dim gwvc As Single
+        Dim mapValue As Single
+        Dim rpmValue As Single
+        Dim mafValue As Single
+        Dim tableHertz As Single
+        Dim gramsPerSecond As Single
+        Dim estVE As Single
         Dim c As Integer
-        Dim jh As Integer
+        Dim n As Integer
         Dim b As Integer
         Dim rpmStep As Integer
-        Dim fta As Integer
-        Dim ftb As Integer
-        Dim OLvrN As Integer
-        Dim selct As Integer
-        Dim slct As Integer
+        Dim rpmCol As Integer
+        Dim nearestRpm As Integer
+        Dim kpaRow As Integer
+        Dim nearestKpa As Integer
+        Dim kpaStep As Integer
         Dim rpmPID As Integer = 1000
         Dim LoadPID As Integer = 1000
         Dim iatpid As Integer = 1000
         Dim mafpid As Integer = 1000
         Dim VE_Total(5, 13, 17) As Single
-        Dim pssilon As String
+        Dim RowString As String
         Dim sw As StreamWriter
 
         For c = 0 To PublicVariables.ScanDataColumnCount
@@ -3077,78 +3076,78 @@ skiphit:
             Exit Function
         End Try
 
-        For jh = 1 To PublicVariables.ScanDataRowCount - 1
-            vEreturn = Val(PublicVariables.ScanData(LoadPID, jh))
-            RPMs = Val(PublicVariables.ScanData(rpmPID, jh))
-            OLvrN = 0
-            fta = 0
+        For n = 1 To PublicVariables.ScanDataRowCount - 1
+            mapValue = Val(PublicVariables.ScanData(LoadPID, n))
+            rpmValue = Val(PublicVariables.ScanData(rpmPID, n))
+            kpaRow = 0
+            rpmCol = 0
 
-            If RPMs < 6400 Then
+            If rpmValue < 6400 Then
                 For rpmStep = 0 To 6400 Step 400
-                    If RPMs - rpmStep >= -199.99 And RPMs - rpmStep <= 199.99 Then
-                        ftb = rpmStep
+                    If rpmValue - rpmStep >= -199.99 And rpmValue - rpmStep <= 199.99 Then
+                        nearestRpm = rpmStep
                         Exit For
                     End If
-                    fta = fta + 1
+                    rpmCol = rpmCol + 1
                 Next
             Else
-                ftb = 6400
-                fta = 16
+                nearestRpm = 6400
+                rpmCol = 16
             End If
 
-            If vEreturn > 20 And vEreturn < 140 Then
+            If mapValue > 20 And mapValue < 140 Then
                 ' Matches a 10 kPa row within 5, as the VE exports do.
-                For slct = 20 To 140 Step 10
-                    If vEreturn - slct >= -5 And vEreturn - slct <= 5 Then
-                        selct = slct
+                For kpaStep = 20 To 140 Step 10
+                    If mapValue - kpaStep >= -5 And mapValue - kpaStep <= 5 Then
+                        nearestKpa = kpaStep
                         Exit For
                     End If
-                    OLvrN = OLvrN + 1
+                    kpaRow = kpaRow + 1
                 Next
             Else
-                If vEreturn <= 20 Then
-                    selct = 20
-                    OLvrN = 0
+                If mapValue <= 20 Then
+                    nearestKpa = 20
+                    kpaRow = 0
                 End If
-                If vEreturn >= 140 Then
-                    selct = 140
-                    OLvrN = 12
+                If mapValue >= 140 Then
+                    nearestKpa = 140
+                    kpaRow = 12
                 End If
             End If
 
             For b = 0 To 80
-                crnt = Val(PublicVariables.ScanData(mafpid, jh))
-                mAFs = Val(PublicVariables.MAFTable(0, b))
-                ' The loop does not exit on a match, so the last matching MAF row supplies GL. GL
-                ' is that row's table value, not interpolated. With no match, GL keeps the
-                ' previous scan row's value.
-                If crnt - mAFs >= -62.5 And crnt - mAFs <= 62.5 Then GL = PublicVariables.MAFTable(1, b)
+                mafValue = Val(PublicVariables.ScanData(mafpid, n))
+                tableHertz = Val(PublicVariables.MAFTable(0, b))
+                ' The loop does not exit on a match, so the last matching MAF row supplies
+                ' gramsPerSecond. It is that row's table value, not interpolated. With no match,
+                ' gramsPerSecond keeps the previous scan row's value.
+                If mafValue - tableHertz >= -62.5 And mafValue - tableHertz <= 62.5 Then gramsPerSecond = PublicVariables.MAFTable(1, b)
             Next
-            VE_Total(0, OLvrN, fta) = VE_Total(0, OLvrN, fta) + 1
-            gwvc = Cell_Calculations.EstimatedVE(PublicVariables.ScanData(iatpid, jh), PublicVariables.ScanData(rpmPID, jh), GL)
+            VE_Total(0, kpaRow, rpmCol) = VE_Total(0, kpaRow, rpmCol) + 1
+            estVE = Cell_Calculations.EstimatedVE(PublicVariables.ScanData(iatpid, n), PublicVariables.ScanData(rpmPID, n), gramsPerSecond)
             ' Each estimate is divided by 100 before summing, so averaged cells hold EstimatedVE /
             ' 100.
-            VE_Total(2, OLvrN, fta) = VE_Total(2, OLvrN, fta) + (gwvc / 100)
+            VE_Total(2, kpaRow, rpmCol) = VE_Total(2, kpaRow, rpmCol) + (estVE / 100)
         Next
-        For slct = 0 To 12
-            pssilon = "kPa " & ((slct + 2) * 10)
+        For kpaStep = 0 To 12
+            RowString = "kPa " & ((kpaStep + 2) * 10)
 
-            For ftb = 0 To 16
+            For rpmStep = 0 To 16
                 ' A cell needs more than one hit to be averaged. Otherwise it takes the loaded VE
                 ' value unchanged, or the fixed default when no VE table is loaded.
-                If VE_Total(0, slct, ftb) > 1 Then
-                    gwvc = VE_Total(2, slct, ftb) / VE_Total(0, slct, ftb)
+                If VE_Total(0, kpaStep, rpmStep) > 1 Then
+                    estVE = VE_Total(2, kpaStep, rpmStep) / VE_Total(0, kpaStep, rpmStep)
                 Else
                     If PublicVariables.VELoaded = True Then
-                        gwvc = PublicVariables.VETable(slct, ftb)
+                        estVE = PublicVariables.VETable(kpaStep, rpmStep)
                     Else
-                        gwvc = 0.80004877!
+                        estVE = 0.80004877!
                     End If
                 End If
-                pssilon = pssilon & "," & gwvc.ToString
-            Next ftb
-            sw.WriteLine(pssilon)
-        Next slct
+                RowString = RowString & "," & estVE.ToString
+            Next rpmStep
+            sw.WriteLine(RowString)
+        Next kpaStep
         sw.Close()
 
     End Function
