@@ -389,10 +389,10 @@ Module Bin_Mod
         Dim LowEnd As Integer
         Dim HighStart As Integer
 
-        hexcs = GetParameters(MyOSID, 1)
+        hexcs = GetParameters(MyOSID, RT.ret_FlashCRC)
         If hexcs <> "" Then
             segstart = Convert.ToInt32(hexcs, 16)
-            hexcs = GetParameters(MyOSID, 2)
+            hexcs = GetParameters(MyOSID, RT.ret_OSIDLoc)
             If hexcs <> "" Then
                 segend = Convert.ToInt32(hexcs, 16)
             Else
@@ -410,7 +410,7 @@ Module Bin_Mod
             Return Cs
         End If
 
-        PCMYear = GetParameters(MyOSID, 3)
+        PCMYear = GetParameters(MyOSID, RT.ret_YearModel)
 
         Internal1 = False
 
@@ -507,7 +507,7 @@ Module Bin_Mod
             ' sum.
             Dim cs As String = GenerateChecksum()
             If cs <> "" Then
-                Dim tempstring As String = CStr(Convert.ToInt32(GetParameters(Current_OSID, 1), 16))
+                Dim tempstring As String = CStr(Convert.ToInt32(GetParameters(Current_OSID, RT.ret_FlashCRC), 16))
 
                 If cs.Length > 8 Then
                     cs = cs.Substring(cs.Length - 8, 8)

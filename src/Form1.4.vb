@@ -321,7 +321,7 @@ Partial Public Class Form1
         Dim TableType As Short
         UseLargeTable = False
         If BinaryFileLoaded = True Then
-            TableType = GetParameters(Current_OSID, 8)
+            TableType = GetParameters(Current_OSID, RT.ret_VERowCount)
             If TableType = 15 And sGetINI(s_File_Path, "Main", "VE_Start_Value", "20") = "20" Then
                 If MessageBox.Show("You have chosen to use the smaller VE table, but the binary file you imported" + vbCrLf + "contains the larger table.  Should the calculations be used for the larger table?", "Table Size Problem", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Yes Then
                     UseLargeTable = True

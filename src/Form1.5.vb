@@ -641,7 +641,7 @@ Partial Public Class Form1
         For i = 0 To 39
             ' Names come from entries 1 to 40 of Table_Information. Slot 40 of the 41-slot array
             ' is never filled, and a blank name leaves its slot Nothing.
-            currentTable = Table_Information(1, i + 1)
+            currentTable = Table_Information(TP.Table_Name, i + 1)
             If currentTable <> "" Then listOfAllTables(i) = currentTable
         Next i
 
@@ -684,35 +684,35 @@ Partial Public Class Form1
         For k = 0 To 40
             ' Only the first matching name is used, and if none matches start_table stays 0.
             ' ListBox1 must have a selection, because a SelectedIndex of -1 makes Items throw.
-            If Table_Information(1, k) = ListBox1.Items(ListBox1.SelectedIndex).ToString Then
+            If Table_Information(TP.Table_Name, k) = ListBox1.Items(ListBox1.SelectedIndex).ToString Then
                 start_table = k
                 Exit For
             End If
         Next
 
         ' get the address of the first element in the table
-        Dim i_byte_of_binary As Integer = Convert.ToInt32(Table_Information(2, start_table), 16)
+        Dim i_byte_of_binary As Integer = Convert.ToInt32(Table_Information(TP.Start_Position, start_table), 16)
         'gets the scaling value for the selected table
-        Dim table_scale As Single = Table_Information(4, start_table)
+        Dim table_scale As Single = Table_Information(TP.Factor, start_table)
         Dim strByte As String = ""
         Dim strDecimal_Equivalent As String = ""
         'Variable used for the number of columns to export to the binary
-        Dim col_limit As Integer = Table_Information(7, start_table)
+        Dim col_limit As Integer = Table_Information(TP.Row_Count, start_table)
         'Variable used for the number of rows to export to the binary
-        Dim row_limit As Integer = Table_Information(6, start_table)
+        Dim row_limit As Integer = Table_Information(TP.Column_Count, start_table)
 
-        ' Entry 10 marks an OS-based table. An empty entry means not OS-based, and any other text
-        ' is converted to Boolean.
-        Dim tempValue As String = Table_Information(10, start_table)
+        ' AllowNegative marks an OS-based table. An empty entry means not OS-based, and any other
+        ' text is converted to Boolean.
+        Dim tempValue As String = Table_Information(TP.AllowNegative, start_table)
 
         'Handles differntiating 8f and OS-Based tables
         If tempValue = "" Then
             b_useOSversion = False
-        Else : b_useOSversion = Table_Information(10, start_table)
+        Else : b_useOSversion = Table_Information(TP.AllowNegative, start_table)
         End If
 
         ' Cells are written row by row, each row col_limit cells wide, starting at the hex address
-        ' from entry 2 of the table information. A table of R rows and C columns takes R × C × 2
+        ' in Start_Position. A table of R rows and C columns takes R × C × 2
         ' bytes, so 16 × 21 cells take 672 bytes.
         Dim k_cell_count As Integer = 0
         Dim l_cell_count As Integer = 0

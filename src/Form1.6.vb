@@ -10,7 +10,7 @@ Partial Public Class Form1
 
     Private Sub FillDataGrid10()
 
-        Dim HighByte As Boolean
+        Dim AllowNegative As Boolean
         Dim x As Integer
         Dim i As Integer
         Dim instruction() As String
@@ -18,8 +18,8 @@ Partial Public Class Form1
         Dim newDataSet As DataSet
         Dim colCtr As Integer
         Dim Multiplier As Single
-        Dim Current_OSID As String
-        Dim EndAddress As String
+        Dim TableColumnCount As String
+        Dim LastRow As String
         Dim BinAddress As Integer
         Dim BinCtr As Integer
         Dim ctr As Integer
@@ -28,7 +28,7 @@ Partial Public Class Form1
         Dim ColumnValue As String
         Dim instruction2 As String
         Dim newTable As DataTable
-        Dim ColumnCount As Integer
+        Dim BytesPerCell As Integer
         Dim newRow As DataRow
         Dim ColSize As Integer
         Dim HighByteData As String
@@ -40,7 +40,7 @@ Partial Public Class Form1
         ' 0 and the first table is shown.
         For x = 0 To 40
 
-            If Table_Information(1, x) = ListBox1.Items(ListBox1.SelectedIndex).ToString Then
+            If Table_Information(TP.Table_Name, x) = ListBox1.Items(ListBox1.SelectedIndex).ToString Then
                 index = x
                 Exit For
             End If
@@ -53,14 +53,14 @@ Partial Public Class Form1
         'Number of Columns:7
         'Number of Rows:6
 
-        DataGrid10.CaptionText = Table_Information(1, index)
+        DataGrid10.CaptionText = Table_Information(TP.Table_Name, index)
 
         'fill out the info boxes
-        Current_OSID = Table_Information(7, index)
-        ' Holds the row count minus one, so the row loop reads exactly Table_Information(6) rows.
-        EndAddress = (Table_Information(6, index) - 1)
+        TableColumnCount = Table_Information(TP.Row_Count, index)
+        ' Holds the row count minus one, so the row loop reads exactly Column_Count rows.
+        LastRow = (Table_Information(TP.Column_Count, index) - 1)
         ' The address is stored as hex text.
-        BinAddress = Convert.ToInt32(Table_Information(2, index), 16)
+        BinAddress = Convert.ToInt32(Table_Information(TP.Start_Position, index), 16)
 
         instruction = New String(100) {}
 
@@ -74,26 +74,26 @@ Partial Public Class Form1
         newDataSet = New DataSet()
         newTable = New DataTable()
 
-        InitialValue = CInt(Val(Table_Information(9, index)))
+        InitialValue = CInt(Val(Table_Information(TP.Row_Header_Start, index)))
         ' A blank column step falls back to 5.
-        If Table_Information(8, index) = "" Then
+        If Table_Information(TP.Row_Header_Step, index) = "" Then
             ColSize = 5
         Else
-            ColSize = CInt(Val(Table_Information(8, index)))
+            ColSize = CInt(Val(Table_Information(TP.Row_Header_Step, index)))
         End If
 
         ' A step of 0 would give every column the same name, which the DataTable rejects as a
         ' duplicate, so it is forced to 1.
         If ColSize = 0 Then ColSize = 1
 
-        Multiplier = CSng(Val(Table_Information(4, index)))
-        ColumnCount = CInt(Val(Table_Information(3, index)))
-        ColumnValue = Table_Information(10, index)
+        Multiplier = CSng(Val(Table_Information(TP.Factor, index)))
+        BytesPerCell = CInt(Val(Table_Information(TP.Element_Size, index)))
+        ColumnValue = Table_Information(TP.AllowNegative, index)
         If ColumnValue = "" Then
-            HighByte = False
+            AllowNegative = False
         Else
             ' The flag is stored as text and must parse as a Boolean, e.g. "True".
-            HighByte = CBool(Table_Information(10, index))
+            AllowNegative = CBool(Table_Information(TP.AllowNegative, index))
         End If
 
         newDataSet = New DataSet
@@ -103,9 +103,8 @@ Partial Public Class Form1
 
             'Create columns for the table
             ctr = InitialValue
-            ' Current_OSID holds the column count from Table_Information(7) and is converted to a
-            ' number implicitly.
-            For colCtr = 0 To (Current_OSID - 1)
+            ' TableColumnCount holds the text of Row_Count and is converted to a number implicitly.
+            For colCtr = 0 To (TableColumnCount - 1)
                 newTable.Columns.Add("col" & colCtr.ToString)
                 ' Column headers run InitialValue, InitialValue + ColSize, ...; e.g. 400 with step
                 ' 200 gives 400, 600, 800.
@@ -128,18 +127,18 @@ Partial Public Class Form1
         'Loop for each row of data.
         Try
             ' BinCtr is never reset between rows, so the table must be stored row after row with
-            ' no gaps: rows * columns * ColumnCount bytes from BinAddress.
+            ' no gaps: rows * columns * BytesPerCell bytes from BinAddress.
             BinCtr = BinAddress
-            For rowCtr = 0 To EndAddress
+            For rowCtr = 0 To LastRow
                 'Create a new row
                 NewGFSRow = newTable.NewRow
 
                 ctr = 0
-                ' Each cell takes ColumnCount bytes, read first byte as the most significant; e.g.
-                ' ColumnCount 2 with bytes 01 F4 gives hex "01F4" = 500 before Multiplier.
-                For ctr = 0 To (Current_OSID - 1)
+                ' Each cell takes BytesPerCell bytes, read first byte as the most significant;
+                ' e.g. BytesPerCell 2 with bytes 01 F4 gives hex "01F4" = 500 before Multiplier.
+                For ctr = 0 To (TableColumnCount - 1)
                     'Loop to count the amount of bytes to read
-                    For i = 1 To ColumnCount
+                    For i = 1 To BytesPerCell
                         'Grab the binary information
                         HighByteData = Hex(BinaryFile(BinCtr))
 
@@ -157,7 +156,7 @@ Partial Public Class Form1
                     Next
 
                     'Check if the high bit is set, if so grab remainder and add to max value
-                    If Convert.ToInt32(instruction2, 16) > 32767 And HighByte Then
+                    If Convert.ToInt32(instruction2, 16) > 32767 And AllowNegative Then
                         ColumnValue = CStr((Convert.ToInt32(instruction2, 16) - 65536) * Multiplier)
                     Else
                         ColumnValue = CStr(Convert.ToInt32(instruction2, 16) * Multiplier)
@@ -207,8 +206,7 @@ Partial Public Class Form1
 
         Dim tmpDesc As String
 
-        ' Column 11 holds the table's description.
-        tmpDesc = Table_Information(11, index)
+        tmpDesc = Table_Information(TP.Table_Description, index)
         TextBox1.Text = tmpDesc
 
     End Sub

@@ -27,7 +27,7 @@ Partial Module TableInformation
 
         ' With no location, every shared value is zeroed and False is returned, so callers never
         ' see the previous table's size or scale.
-        Dim location As String = GetParameters(OSID, 7)
+        Dim location As String = GetParameters(OSID, RT.ret_VELoc)
 
         If location = "" Then
             Multiplier = 0
@@ -38,7 +38,7 @@ Partial Module TableInformation
         Else
             ' About 1/4096 per step, with 17 columns. The row count comes from the parameter set.
             Multiplier = 0.0002441406
-            Row_Count = GetParameters(OSID, 8)
+            Row_Count = GetParameters(OSID, RT.ret_VERowCount)
             Column_Count = 17
             Table_Location = location
             Get_VE_Table_Info = True
@@ -46,7 +46,7 @@ Partial Module TableInformation
     End Function
     Public Function Get_MAF_Table_Info(ByVal OSID As String) As Boolean
 
-        Dim location As String = GetParameters(OSID, 6)
+        Dim location As String = GetParameters(OSID, RT.ret_MAFLoc)
 
         If location = "" Then
             Multiplier = 0
@@ -65,7 +65,7 @@ Partial Module TableInformation
     End Function
     Public Function Get_GFS_Table_Info(ByVal OSID As String) As Boolean
 
-        Dim location As String = GetParameters(OSID, 5)
+        Dim location As String = GetParameters(OSID, RT.ret_GFSLoc)
 
         If location = "" Then
             Multiplier = 0
@@ -83,7 +83,7 @@ Partial Module TableInformation
     End Function
     Public Function GetPEEnableTPS(ByVal EngineRPM As String) As Single
 
-        Dim GetBaseAndVar As String = GetParameters(Current_OSID, 13)
+        Dim GetBaseAndVar As String = GetParameters(Current_OSID, RT.ret_PEEnableTPS)
         GetPEEnableTPS = 0
 
         Dim iLightVarCount As Integer
@@ -123,7 +123,7 @@ Partial Module TableInformation
     Public Function GetBasePEAF(ByVal EngineTemp As String) As Single
         GetBasePEAF = 0
 
-        Dim GetBaseAndVar As String = GetParameters(Current_OSID, 11)
+        Dim GetBaseAndVar As String = GetParameters(Current_OSID, RT.ret_BasePEAF)
         If GetBaseAndVar <> "" Then
             Dim PEAddFuelHex As Long = Convert.ToInt32(GetBaseAndVar, 16)
             Dim i As Integer
@@ -162,7 +162,7 @@ Partial Module TableInformation
     Public Function GetPEvsTPS(ByVal TPPosition As String) As Single
         GetPEvsTPS = 0
 
-        Dim GetBaseAndVar As String = GetParameters(Current_OSID, 9)
+        Dim GetBaseAndVar As String = GetParameters(Current_OSID, RT.ret_PEvsTPS)
         If GetBaseAndVar <> "" Then
             Dim PEAddFuelHex As Long = Convert.ToInt32(GetBaseAndVar, 16)
             Dim PETPaddateByte As String
@@ -215,7 +215,7 @@ Partial Module TableInformation
 
         GetPEvsTime = 0
 
-        Dim GetBaseAndVar As String = GetParameters(Current_OSID, 12)
+        Dim GetBaseAndVar As String = GetParameters(Current_OSID, RT.ret_PERPMvsTime)
         If GetBaseAndVar <> "" Then
             Dim PETbyteHex As Long = Convert.ToInt32(GetBaseAndVar, 16)
             Dim iRPMrow As Integer = 0

@@ -853,7 +853,7 @@ Create_Config_File_End:
         'Update the MBTS table in the bin file
         If ErrorEncountered = False And BinaryFileLoaded = True Then
             Get_GFS_Table_Info(Current_OSID)
-            Byte_Location = System.Convert.ToInt32(GetParameters(CLng(Current_OSID), 4), 16)
+            Byte_Location = System.Convert.ToInt32(GetParameters(CLng(Current_OSID), RT.ret_MBTSLoc), 16)
             ' Bytes are written column by column: all 16 load cells of one RPM column, then the
             ' next column. Each cell takes two bytes, first two hex characters first, so 21 x 16 x
             ' 2 = 672 bytes are written from the start offset.
