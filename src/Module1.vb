@@ -2028,8 +2028,8 @@ skiphit:
         Dim AFR As Integer = 100
         Dim GEAR As Integer = 100
         Dim MakeCell As Single
-        Dim eAF As Boolean
-        Dim chbc As Boolean
+        Dim inThirdGear As Boolean
+        Dim thirdGearOnly As Boolean
         ' Per cell, indexed by kPa row and RPM column. Row 0 counts hits, 1 sums trim, 2 holds the
         ' last MAP seen, 3 the average trim, 4 the adjustment and 5 the new VE value.
         Dim myArray(5, 15, 17) As Single
@@ -2064,9 +2064,9 @@ skiphit:
         End Try
 
         If GEAR < 100 Then
-            chbc = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
+            thirdGearOnly = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
         Else
-            chbc = False
+            thirdGearOnly = False
         End If
 
         ' Read in the data
@@ -2079,19 +2079,19 @@ skiphit:
             rpmCol = 0
 
             ' Check 3rd gear
-            If chbc = True Then
+            If thirdGearOnly = True Then
                 If PublicVariables.ScanData(GEAR, n) = 3 Then
-                    eAF = True
+                    inThirdGear = True
                 Else
-                    eAF = False
+                    inThirdGear = False
                 End If
             Else
-                eAF = True
+                inThirdGear = True
             End If
 
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
-                If mapValue > 97 And mapValue < 102 And rpmValue > 600 And eAF Then
+                If mapValue > 97 And mapValue < 102 And rpmValue > 600 And inThirdGear Then
                     If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
                         rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
@@ -2519,8 +2519,8 @@ skiphit:
         Dim AFR As Integer = 100
         Dim GEAR As Integer = 100
         Dim MakeCell As Single
-        Dim eAF As Boolean
-        Dim chbc As Boolean
+        Dim inThirdGear As Boolean
+        Dim thirdGearOnly As Boolean
         Dim myArray(5, 15, 17) As Single
         Dim PEArray(6, 16) As Single
         Dim hexValue As String
@@ -2553,9 +2553,9 @@ skiphit:
         End Try
 
         If GEAR < 100 Then
-            chbc = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
+            thirdGearOnly = ReadINI.sGetINI(PublicVariables.s_File_Path, "Main", "Use3rdonly", True)
         Else
-            chbc = False
+            thirdGearOnly = False
         End If
 
         ' Read in the data
@@ -2568,19 +2568,19 @@ skiphit:
             rpmCol = 0
 
             ' Check 3rd gear
-            If chbc = True Then
+            If thirdGearOnly = True Then
                 If PublicVariables.ScanData(GEAR, n) = 3 Then
-                    eAF = True
+                    inThirdGear = True
                 Else
-                    eAF = False
+                    inThirdGear = False
                 End If
             Else
-                eAF = True
+                inThirdGear = True
             End If
 
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
-                If mapValue > 97 And mapValue < 102 And rpmValue > 600 And eAF Then
+                If mapValue > 97 And mapValue < 102 And rpmValue > 600 And inThirdGear Then
                     If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
                         rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
