@@ -1457,10 +1457,10 @@ Friend Module Module1
                 ' point where boost begins. These rows are gathered before the A/F filter, so a
                 ' row the A/F filter later drops still counts here.
                 If PublicVariables.ScanData(mapkPa, a) > 97 And PublicVariables.ScanData(mapkPa, a) < 102 And PublicVariables.ScanData(RPM, a) > 600 And inThirdGear Then
+                    rpmCell = Cell_Calculations.GetRPMCell(PublicVariables.ScanData(RPM, a), True)
                     ' Only rows where TP has not dropped since the previous row add to the
                     ' averages. High and low TP below take every qualifying row.
                     If Val(PublicVariables.ScanData(TPS, a - 1)) <= Val(PublicVariables.ScanData(TPS, a)) Then
-                        rpmCell = Cell_Calculations.GetRPMCell(PublicVariables.ScanData(RPM, a), True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(TPS, a))
                         PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, a))
                         PEArray(2, rpmCell) = PEArray(2, rpmCell) + mafValue
@@ -2092,8 +2092,8 @@ skiphit:
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
                 If mapValue > 97 And mapValue < 102 And rpmValue > 600 And inThirdGear Then
+                    rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                     If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
-                        rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
                         PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, n))
                         If maf < 100 Then
@@ -2581,8 +2581,8 @@ skiphit:
             ' Find hits on the PE_Enable_TPS table for PE data
             If tpCol < 100 Then
                 If mapValue > 97 And mapValue < 102 And rpmValue > 600 And inThirdGear Then
+                    rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                     If Val(PublicVariables.ScanData(tpCol, n - 1)) <= Val(PublicVariables.ScanData(tpCol, n)) Then
-                        rpmCell = Cell_Calculations.GetRPMCell(rpmValue, True)
                         PEArray(0, rpmCell) = PEArray(0, rpmCell) + CDbl(PublicVariables.ScanData(tpCol, n))
                         PEArray(1, rpmCell) = PEArray(1, rpmCell) + CDbl(PublicVariables.ScanData(RPM, n))
                         If maf < 100 Then

@@ -66,6 +66,31 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub ABoostRowWhoseTpDroppedTakesItsOwnCellsLowTp()
+        Using main As Form1 = OpenMain()
+            Load(main, Files.Make("tpdrop.csv", "Time,RPM,MAF,LTFT,STFT,MAP(kPa),TP %,FT Cell,Gear,A/F,IAT", "3.1,2410,3520,-2.3,0.8,49,16.1,2,3,14.6,32",
+                 "4.0,2000,6020,1.6,0.0,98,8.0,3,3,13.2,33", "4.1,2080,6510,1.6,0.0,99,9.5,3,3,12.9,33", "4.2,2150,7010,1.6,0.0,100,12.0,3,3,12.6,33",
+                 "4.3,2190,7490,1.6,0.0,101,15.5,3,3,12.5,33"), ScanAndSettingsTests.MafTable("maf.csv"), VeTable("ve.csv"))
+            Dim report As Func(Of Button, String()) = Function(export)
+                                                          Dim exported As String = Files.Target("tpdrop-" & export.Name & ".csv")
+                                                          Using d As New Dialogs(Options(TpsRange("")), Dialogs.Pick(exported), "No")
+                                                              export.PerformClick()
+                                                          End Using
+                                                          Return File.ReadAllLines(Path.ChangeExtension(exported, "txt"))
+                                                      End Function
+            Const cell2000 As String = "RPM Cell: 2000   Average TPS: 12.3333   High TPS: 15.5   Low TPS: 8"
+            Assert.Contains(cell2000, report(main.Button7))
+            Assert.Contains(cell2000, report(main.Button8))
+            VarianceFileTests.VeRowsFromZero(main)
+            Using d As New Dialogs(Dialogs.Pick(VeTable("ve0.csv", 0)))
+                main.Button6.PerformClick()
+            End Using
+            Assert.Contains(cell2000, report(main.Button8))
+            main.Hide()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub VeCellsWithoutHitsKeepTheirValueAtHitCountZero()
         Using main As Form1 = OpenMain()
             Load(main, ScanAndSettingsTests.PowrTunerScan("scan.csv"), ve:=VeTable("ve.csv"))
